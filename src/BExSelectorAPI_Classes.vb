@@ -808,7 +808,7 @@ Public Class SelHierSelectionConditions
             Return MyBase.IndexOf(iValue)
         End Get
         Set(ByVal Value As Int32)
-            MyBase.IndexOf(iValue) = Value
+            CType(Me, SelCollectionBase).IndexOf(iValue) = Value
         End Set
     End Property
 #End Region

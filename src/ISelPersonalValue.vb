@@ -31,4 +31,5 @@ Public Interface ISelPersonalValue
     ''' </summary>
     Property Children As ISelPersonalValues
     Property HierVersion As String
+    Property FlatValue As ISelSelectionValue
 End Interface

@@ -218,14 +218,14 @@ Public Class SELConvert
 
     End Function
 
-    Public Shared Function ToAllowedReadModes(ByVal iAbapValues() As BExSelectorDeSer.BExSelectorDeSer_ReadMode) As SELTReadMode()
+    Public Shared Function ToAllowedReadModes(ByVal iAbapValues() As BExSelectorDeSer_ReadMode) As SELTReadMode()
 
         ' The result has one entry per input item, in input order.
         Dim mRetVal(iAbapValues.Length - 1) As SELTReadMode
         Dim i As Integer = 0
         Dim mReadMode As SELTReadMode
 
-        For Each mAbapItem As BExSelectorDeSer.BExSelectorDeSer_ReadMode In iAbapValues
+        For Each mAbapItem As BExSelectorDeSer_ReadMode In iAbapValues
             ' Copy given read mode into appropriate return-flag
             Select Case mAbapItem.READ_MODE
                 Case "M"

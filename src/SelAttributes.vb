@@ -72,7 +72,7 @@ Partial Friend Class SelAttributes
     ''' This looks up by key string, not by attribute instance.
     ''' </summary>
     Private Function ContainsFromInterface(ByVal iKey As String) As Boolean Implements ISelAttributes.Contains
-        Return Contains(iKey)
+        Return MyBase.Contains(iKey)
     End Function
 
     Private Property ItemFromInterface(ByVal iKey As String) As ISelAttribute Implements ISelAttributes.Item

@@ -46,7 +46,7 @@ Friend Class SelCollectionTemplate
         Get
             ' Gets the position through the base Item overload that takes an entry rather than an
             ' index or key.
-            Return MyBase.Item(iValue)
+            Return MyBase.IndexOf(iValue)
         End Get
     End Property
 #End Region 'Collection

@@ -516,7 +516,7 @@ Public Class SelGetMetaData
         ' A read mode that is already chosen is kept; only an unset (Nil) one takes the
         ' run-time proposal. This must stay after the F4QUERYEXEC block so that the proposal
         ' is current.
-        If cInfoObject.ReadMode = SELTReadMode.Nil Then
+        If cInfoObject.ReadMode = SELTReadMode.Default Then
             cInfoObject.ReadMode = cInfoObject.QueryRunTimeReadMode
         End If
         ' Planning overrides any mode set above when a planning read mode is required, the
@@ -1782,7 +1782,7 @@ Public Class SelGetMetaData
                 Dim highValue As String = selPersValue.HighText
                 ' An object that allows only a single range takes no range entries from
                 ' history.
-                If cInfoObject.RangeMultiplicity = SELTRangeMultiplicity.SingleRange Then
+                If cInfoObject.RangeMultiplicity = SELTMultiplicity.Single Then
                     canAdd = False
                 End If
                 selPersValue.TechName = selPersValue.LowExternalValue & " - " & selPersValue.HighExternalValue

@@ -23,7 +23,7 @@ Public Class SelHierValue
 
 #Region "Public properties"
   ''' <summary>Name of the hierarchy node (Technical name of dimension member).</summary>
-  Public Overloads Property TechName() As String
+  Public Overloads Property TechName() As String Implements ISelSelectionValue.TechName
     Get
       Return pTechName
     End Get
@@ -33,7 +33,7 @@ Public Class SelHierValue
   End Property
 
   ''' <summary>Display text of hierarchy node (Descriptive name of dimension member).</summary>
-  Public Overloads ReadOnly Property DisplayText() As String
+  Public Overloads ReadOnly Property DisplayText() As String Implements ISelTexts.DisplayText
     Get
       Return pDisplayText
     End Get

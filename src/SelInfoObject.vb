@@ -117,7 +117,7 @@ Friend Class SelInfoObject
     End Set
   End Property
 
-  Friend Property AllowSettings() As Boolean
+  Friend Property AllowSettings() As Boolean Implements ISelInfoObject.AllowSettings
     Get
       ' Friend-only alias for the display-settings flag; it is not part of ISelInfoObject.
       Return pAllowDisplaySettings
@@ -358,7 +358,7 @@ Friend Class SelInfoObject
   End Function
 
   Public Function AddHierarchy(ByVal iHierarchy As ISelHierarchy) As Boolean Implements ISelInfoObject.AddHierarchy
-    pHierarchies.Add(iHierarchy)
+    pHierarchies.Add(CType(iHierarchy, SelHierarchy))
   End Function
 
   Public Property AllowRestrictions() As Boolean Implements com.sap.bi.et.selector.api.ISelInfoObject.AllowRestrictions

@@ -5,7 +5,7 @@ Imports com.sap.bi.et.selector.xbase
 ''' internal, external, not-converted and text forms, plus hierarchy context. Its collection key is
 ''' computed by SELConvert.ToSelectedValueKey from the current state on every read.
 ''' </summary>
-Public Class SelSelectedValue
+Partial Public Class SelSelectedValue
   Inherits SelCollectionEntryBase
   Implements ISelFullSelectedValue
 
@@ -44,10 +44,6 @@ Public Class SelSelectedValue
   Private pIgnoredAdd As String
   ''' <summary>Text of a hierarchy node.</summary>
   Private pHierText As String
-  ''' <summary>Offset value of a variable displayed as INTERVAL.</summary>
-  Private pShiftHigh As String
-  ''' <summary>Offset value of a variable displayed as INTERVAL.</summary>
-  Private pShiftLow As String
   ''' <summary>Up to date of a hierarchy.</summary>
   Private pDateTo As String
   ''' <summary>Up to date of a hierarchy in external format.</summary>
@@ -252,28 +248,6 @@ Public Class SelSelectedValue
     End Get
     Set(ByVal Value As String)
       pHierText = Value
-    End Set
-  End Property
-
-  ''' <summary>Offset value of a variable displayed as INTERVAL.</summary>
-  Public Property ShiftHigh() As String
-    Get
-      ' ShiftHigh and ShiftLow are not interface members, so they are reachable only through the
-      ' class type.
-      Return pShiftHigh
-    End Get
-    Set(ByVal Value As String)
-      pShiftHigh = Value
-    End Set
-  End Property
-
-  ''' <summary>Offset value of a variable displayed as INTERVAL.</summary>
-  Public Property ShiftLow() As String
-    Get
-      Return pShiftLow
-    End Get
-    Set(ByVal Value As String)
-      pShiftLow = Value
     End Set
   End Property
 

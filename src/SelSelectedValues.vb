@@ -3,7 +3,7 @@ Imports com.sap.bi.et.selector.xbase
 ''' <summary>
 ''' Collection of the filter values a user picked, with typed wrappers over SelCollectionBase.
 ''' </summary>
-Public Class SelSelectedValues
+Partial Public Class SelSelectedValues
   Inherits SelCollectionBase
   Implements ISelFullSelectedValues
 
@@ -64,7 +64,7 @@ Public Class SelSelectedValues
   ''' <summary>Returns the Index of the SelectedValue object in the SelectedValues object.</summary>
   Public Overloads ReadOnly Property IndexOf(ByVal iValue As SelSelectedValue) As Integer
     Get
-      Return Me(iValue)
+      Return MyBase.IndexOf(iValue)
     End Get
   End Property
 

@@ -73,7 +73,7 @@ Friend Class SelHierNodeValues
     Get
 
       ' The cast selects the base IndexOf that takes an entry.
-      Return MyBase.IndexOf(CType(iValue, SelCollectionBase.ISelCollectionEntry))
+      Return MyBase.IndexOf(CType(iValue, ISelCollectionEntry))
 
     End Get
   End Property

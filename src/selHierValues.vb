@@ -73,7 +73,7 @@ Public Class SelHierValues
     Public ReadOnly Property IndexOf(ByVal iValue As SelHierValue) As Integer
         Get
 
-            Return MyBase.IndexOf(CType(iValue, SelCollectionBase.ISelCollectionEntry))
+            Return MyBase.IndexOf(CType(iValue, ISelCollectionEntry))
 
         End Get
     End Property

@@ -72,7 +72,7 @@ Friend Class SelHierarchies
     Get
 
       ' The cast selects the base IndexOf that takes an entry rather than a key string.
-      Return MyBase.IndexOf(CType(iValue, SelCollectionBase.ISelCollectionEntry))
+      Return MyBase.IndexOf(CType(iValue, ISelCollectionEntry))
 
     End Get
   End Property

@@ -71,7 +71,7 @@ Friend Class SelInfoObjects
   Public ReadOnly Property IndexOf(ByVal iValue As SelInfoObject) As Integer
     Get
 
-      Return MyBase.IndexOf(CType(iValue, SelCollectionBase.ISelCollectionEntry))
+      Return MyBase.IndexOf(CType(iValue, ISelCollectionEntry))
 
     End Get
   End Property

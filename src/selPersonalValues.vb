@@ -68,7 +68,7 @@ Public Class SelPersonalValues
     End Property
     Public ReadOnly Property IndexOf(ByVal iValue As SelPersonalValue) As Integer
         Get
-            Return MyBase.IndexOf(CType(iValue, SelCollectionBase.ISelCollectionEntry))
+            Return MyBase.IndexOf(CType(iValue, ISelCollectionEntry))
         End Get
     End Property
     ''' <summary>

@@ -83,7 +83,7 @@ Public Class SelSelectionConditions
         Get
 
             ' The cast selects the base IndexOf that takes an entry.
-            Return MyBase.IndexOf(CType(iValue, SelCollectionBase.ISelCollectionEntry))
+            Return MyBase.IndexOf(CType(iValue, ISelCollectionEntry))
 
         End Get
     End Property

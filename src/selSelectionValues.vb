@@ -85,7 +85,7 @@ Friend Class SelSelectionValues
     Public ReadOnly Property IndexOf(ByVal iValue As SelSelectionValue) As Integer
         Get
 
-            Return MyBase.IndexOf(CType(iValue, SelCollectionBase.ISelCollectionEntry))
+            Return MyBase.IndexOf(CType(iValue, ISelCollectionEntry))
 
         End Get
     End Property
