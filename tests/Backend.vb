@@ -1,0 +1,11 @@
+Imports com.sap.bi.et.Communication
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>Connects the backend stand-in to the tests' data file, with an empty reply cache.</summary>
+Friend Module Backend
+    Public Sub Connect()
+        SELDataCache.ClearCache()
+        CommunicationFactory.Connect(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Backend).Assembly.Location), "data.xml"))
+    End Sub
+End Module
