@@ -1,5 +1,6 @@
 ' Stand-in for the remote reporting backend: answers meta data, value structure, values and fetch.
-' Part of SelectorBackend (see SelectorBackend.vb for the data it answers from).
+' Part of SelectorBackend (see SelectorBackend.vb for the data it answers from). A compound's value
+' of a characteristic value is kept like an attribute's, in ATTRVALUE.
 Imports System.Globalization
 Imports System.Text.RegularExpressions
 
@@ -102,7 +103,6 @@ Namespace com.sap.bi.et.Communication
         ''' </summary>
         Private Function AnswerGetValues(ByVal iRequest As Request) As XElement
             Dim lName As String = iRequest.Value("IOBJNM")
-            Characteristic(lName)
             Dim lColumns As List(Of String()) = ValueColumns(iRequest)
             Dim lMaxRows As Integer = CInt(Val(iRequest.Value("MAX_ROWS")))
             Dim lRows As IEnumerable(Of DataRow) = Rows("VALUE", "IOBJNM", lName).Where(Function(lRow) PassesFilters(iRequest, lName, lRow))

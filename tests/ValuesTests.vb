@@ -47,6 +47,8 @@ Public Class ValuesTests
             SELDataCache.ClearCache()
             Assert.Equal(SELTProcessResult.Success, lContext.ValueSource.LoadInfoObject("0CUSTOMER", lContext.SelectionObject))
             Assert.Equal("Customer", lContext.SelectionObject.LongText)
+            lContext.ValueSource.LoadValues(lContext.SelectionObject, Nothing, lContext.SelectionObject.Attributes)
+            Assert.Equal(10, lContext.ValueSource.Values.Count)
         Next
         Assert.True(SELContextFactory.ContextQDIsFilterArea)
         SELContextFactory.ContextQDIsFilterArea = False
@@ -70,6 +72,17 @@ Public Class ValuesTests
         Dim lAgain As ISelContext = SELContextFactory.GetDefaultContext(SELTCaller.AnalyzerFilter, "0CUSTOMER")
         lContext.ValueSource.LoadInfoObject("0CUSTOMER", lAgain.SelectionObject)
         Assert.Equal(2, lAgain.SelectionObject.Attributes.Count)
+    End Sub
+
+    <Fact>
+    Public Sub CompoundIsAnAttributeWithItsValues()
+        Dim lContext As ISelContext = Loaded("0REGION")
+        Dim lCompound As ISelAttribute = lContext.SelectionObject.Attributes.Cast(Of ISelAttribute).Single()
+        Assert.True(lContext.SelectionObject.IsCompoundCharacteristic)
+        Assert.Equal("COMP", lCompound.Role)
+        lCompound.Visible = True
+        lContext.ValueSource.LoadValues(lContext.SelectionObject, Nothing, lContext.SelectionObject.Attributes)
+        Assert.Equal("US", lContext.ValueSource.Values(1).AttributeKey("0COUNTRY"))
     End Sub
 
     <Fact>
