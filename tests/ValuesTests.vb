@@ -60,7 +60,7 @@ Public Class ValuesTests
     Public Sub LoadInfoObjectFillsMetaDataAndCachesTheReply()
         Dim lContext As ISelContext = Loaded("0CUSTOMER")
         Dim lObject As ISelInfoObject = lContext.SelectionObject
-        Assert.Equal({"0COUNTRY", "0CITY"}, lObject.Attributes.Cast(Of ISelAttribute).Select(Function(a) a.TechName))
+        Assert.Equal({"0COUNTRY", "0CITY"}, lObject.Attributes.Cast(Of ISelAttribute).Select(Function(lAttribute) lAttribute.TechName))
         Assert.Equal("Country", lObject.Attributes.Cast(Of ISelAttribute).First().LongText)
         Assert.Equal({SELTReadMode.MasterData, SELTReadMode.Dimension, SELTReadMode.Query}, lObject.AllowedReadModes)
         Assert.True(lObject.AllowedTextTypes.LongText AndAlso lObject.AllowTextSearch AndAlso lObject.AllowHierarchies AndAlso lObject.IsTempHierJoinAllowed)
@@ -116,25 +116,25 @@ Public Class ValuesTests
     <Fact>
     Public Sub FilterOptionsAndSigns()
         Dim lContext As ISelContext = Loaded("0CUSTOMER")
-        Dim I As SELTSignType = SELTSignType.Including
-        Assert.Equal("1010", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.Equal, "1010")))
-        Assert.Equal("", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.Equal, "999")))
-        Assert.Equal("1000 1011", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.NotBetween, "1001", "1010")))
-        Assert.Equal("1000 1001", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.LessEqual, "1001")))
-        Assert.Equal("1000", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.LessThan, "1001")))
-        Assert.Equal("1010 1011", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.GreaterEqual, "1010")))
-        Assert.Equal("1011", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.GreaterThan, "1010")))
+        Dim lIn As SELTSignType = SELTSignType.Including
+        Assert.Equal("1010", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.Equal, "1010")))
+        Assert.Equal("", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.Equal, "999")))
+        Assert.Equal("1000 1011", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.NotBetween, "1001", "1010")))
+        Assert.Equal("1000 1001", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.LessEqual, "1001")))
+        Assert.Equal("1000", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.LessThan, "1001")))
+        Assert.Equal("1010 1011", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.GreaterEqual, "1010")))
+        Assert.Equal("1011", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.GreaterThan, "1010")))
         ' CP: * any text, + one character, case ignored; a value without * is searched as *value*.
-        Assert.Equal("1005 1009", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.ContainsPattern, "+a*S*", iFormat:=SELTPresFormat.LongText)))
-        Assert.Equal("1003", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.ContainsPattern, "SS", iFormat:=SELTPresFormat.ShortText)))
+        Assert.Equal("1005 1009", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.ContainsPattern, "+a*S*", iFormat:=SELTPresFormat.LongText)))
+        Assert.Equal("1003", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.ContainsPattern, "SS", iFormat:=SELTPresFormat.ShortText)))
         ' Signs: any including condition, then no excluding one (NE, EQ); on an attribute too.
-        Assert.Equal("1001 1002", Found(lContext, Condition("0CUSTOMER", I, SELTOperatorType.LessEqual, "1002"),
+        Assert.Equal("1001 1002", Found(lContext, Condition("0CUSTOMER", lIn, SELTOperatorType.LessEqual, "1002"),
                                         Condition("0CUSTOMER", SELTSignType.Excluding, SELTOperatorType.Equal, "1000"),
                                         Condition("0CUSTOMER", SELTSignType.Including, SELTOperatorType.Equal, "1011"),
                                         Condition("0CUSTOMER", SELTSignType.Excluding, SELTOperatorType.Equal, "1011")))
-        Assert.Equal("1000 1003", Found(lContext, Condition("0COUNTRY", I, SELTOperatorType.NotEqual, "DE"),
+        Assert.Equal("1000 1003", Found(lContext, Condition("0COUNTRY", lIn, SELTOperatorType.NotEqual, "DE"),
                                         Condition("0COUNTRY", SELTSignType.Excluding, SELTOperatorType.Equal, "FR"),
-                                        Condition("0CUSTOMER", I, SELTOperatorType.LessEqual, "1003")))
+                                        Condition("0CUSTOMER", lIn, SELTOperatorType.LessEqual, "1003")))
     End Sub
 
     <Fact>
