@@ -1,9 +1,30 @@
+Imports com.sap.bi.et.Communication
 Imports com.sap.bi.et.selector.api
 
 ' Plays a caller of the library: connects the backend stand-in to its data file, gets a context
 ' and runs the jobs, printing what comes back.
 Module Program
     Sub Main(ByVal iArgs() As String)
-        Console.WriteLine("ToAbap(True) = """ & SELConvert.ToAbap(True) & """")
+        CommunicationFactory.Connect(If(iArgs.Length > 0, iArgs(0), "data.xml"))
+        Dim lContext As ISelContext = SELContextFactory.GetDefaultContext(SELTCaller.ValueHelpTool, "0CUSTOMER", "CUBE1")
+        Dim lObject As ISelInfoObject = lContext.SelectionObject
+        Dim lSource As ISelGetMetaData = lContext.ValueSource
+
+        lSource.LoadInfoObject("0CUSTOMER", lObject)
+        Console.WriteLine("Characteristic: " & lObject.TechName & " (" & lObject.LongText & "), " & lObject.Attributes.Count & " attributes")
+
+        lSource.LoadValues(lObject, Nothing, lObject.Attributes)
+        Console.WriteLine("First page: " & lSource.Values.Count & " values")
+        While lSource.FetchValues("0CUSTOMER") AndAlso lSource.MergeValues()
+        End While
+        Console.WriteLine("All pages: " & lSource.Values.Count & " values")
+        For i As Integer = 0 To lSource.Values.Count - 1
+            Console.WriteLine("  " & lSource.Values(i).TechName & "  " & lSource.Values(i).LongText)
+        Next
+
+        Dim lConditions As ISelSelectionConditions = New SelSelectionConditions
+        lConditions.Add(New SelSelectionCondition With {.ObjName = "0CUSTOMER", .Sign = SELTSignType.Including, .Operator = SELTOperatorType.ContainsPattern, .LowValue = "10*", .PresentationFormat = SELTPresFormat.External})
+        lSource.LoadSearchResults(lObject, lConditions, lObject.Attributes)
+        Console.WriteLine("Search 10*: " & lSource.SearchResults.Count & " values")
     End Sub
 End Module
