@@ -156,7 +156,7 @@ Public Class SelTempHierMetaData
         cTextColumn3.MappingName = "DisplayText"
 
         Dim iCellWidth As Integer
-        iColumns = CInt((cDataGrid.Width - cTableStyle.RowHeaderWidth - 10) / iCellWidth)
+        iColumns = CInt((cDataGrid.Width - cTableStyle.RowHeaderWidth - 10) / iColumns)
         ' A width of 0 hides the key column while keeping its mapping in the style.
         cTextColumn1.Width = 0
         cTextColumn2.Width = iColumns
