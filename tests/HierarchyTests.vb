@@ -80,13 +80,8 @@ Public Class HierarchyTests
 
     <Fact>
     Public Sub LoadHierSearchResultsFindsNodesWithTheirPath()
-        Dim lContext As SelContext = RegionsContext()
-        Dim lObject As ISelInfoObject = lContext.SelectionObject
-        Dim lConditions As New SelHierSelectionConditions
-        lConditions.Add(New SelHierSelectionCondition With {.ObjName = "0CUSTOMER", .Operator = SELTOperatorType.ContainsPattern, .LowValue = "becker"})
-        lContext.ValueSource.LoadHierSearchResults(lObject, lConditions, Nothing, lObject.ActiveHierarchy)
-        Dim lResults As ISelSelectionValues = lContext.ValueSource.HierSearchResults
-        Assert.Equal({"WORLD", "EUROPE", "1001"}, Enumerable.Range(0, lResults.Count).Select(Function(i) lResults(i).TechName))
+        Dim lResults As ISelSelectionValues = Search(New SelHierSelectionCondition With {.Operator = SELTOperatorType.ContainsPattern, .LowValue = "becker"})
+        Assert.Equal({"WORLD", "EUROPE", "1001"}, Keys(lResults))
         Assert.False(lResults(1).IsLeafNode)
         Assert.True(lResults(2).IsLeafNode)
         Assert.Equal("Becker Trading GmbH", lResults(2).LongText)
@@ -104,6 +99,7 @@ Public Class HierarchyTests
             lSource.BindValues(lGrid, lContext.SelectionObject)
             Assert.Same(lSource.Values, lGrid.DataSource)
             Assert.Equal(3, lGrid.TableStyles(0).GridColumnStyles.Count)
+            Assert.True(lGrid.TableStyles(0).GridColumnStyles(1).Width > 100)
         End Using
         lSource.LoadValues(SELContextFactory.GetDefaultContext(SELTCaller.AnalyzerFilter, "0COUNTRY").SelectionObject, Nothing, Nothing)
         Assert.Equal(0, lSource.Values.Count)
@@ -123,6 +119,53 @@ Public Class HierarchyTests
             Assert.Same(lSource.Values, lGrid.DataSource)
             Assert.Equal(2, lGrid.BindingContext(lGrid.DataSource).Count)
         End Using
+    End Sub
+
+    ''' <summary>Searches the REGIONS hierarchy with the given conditions; returns what it found.</summary>
+    Private Shared Function Search(ByVal ParamArray iConditions() As SelHierSelectionCondition) As ISelSelectionValues
+        Dim lContext As SelContext = RegionsContext()
+        Dim lConditions As New SelHierSelectionConditions
+        For Each lCondition As SelHierSelectionCondition In iConditions
+            lCondition.ObjName = "0CUSTOMER"
+            lConditions.Add(lCondition)
+        Next
+        lContext.ValueSource.LoadHierSearchResults(lContext.SelectionObject, lConditions, Nothing, lContext.SelectionObject.ActiveHierarchy)
+        Return lContext.ValueSource.HierSearchResults
+    End Function
+
+    Private Shared Function Keys(ByVal iValues As ISelSelectionValues) As String()
+        Return Enumerable.Range(0, iValues.Count).Select(Function(i) iValues(i).TechName).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub HierSearchMatchesTextOrKey()
+        Dim lResults As ISelSelectionValues = Search(New SelHierSelectionCondition With {.Operator = SELTOperatorType.Equal, .LowValue = "Miller Limited"},
+                                                     New SelHierSelectionCondition With {.Operator = SELTOperatorType.Equal, .LowValue = "1002"})
+        Assert.Equal({"WORLD", "EUROPE", "AMERICA", "1002", "1000"}, Keys(lResults))
+        Assert.Equal("0CUSTOMER", lResults(4).NodeIObjName)
+        Assert.Equal("0000001000", lResults(4).InternalValue)
+        Assert.Empty(Keys(Search(New SelHierSelectionCondition With {.Operator = SELTOperatorType.Equal, .LowValue = "Miller"})))
+    End Sub
+
+    <Fact>
+    Public Sub HierSearchStopsAtTheLevelLimitBelowTheParent()
+        Assert.Equal({"WORLD", "EUROPE", "AMERICA"}, Keys(Search(New SelHierSelectionCondition With {.Operator = SELTOperatorType.ContainsPattern, .MaxSearchLevel = 2})))
+        Assert.Equal({"WORLD", "AMERICA", "1000"}, Keys(Search(New SelHierSelectionCondition With {.Operator = SELTOperatorType.ContainsPattern, .LowValue = "*", .ParentNodeId = "3", .MaxSearchLevel = 1})))
+    End Sub
+
+    <Fact>
+    Public Sub UnknownHierarchyShowsTheBackendMessage()
+        Dim lContext As SelContext = RegionsContext("NOPE")
+        Dim lObject As ISelInfoObject = lContext.SelectionObject
+        Dim lMessages As New IO.StringWriter
+        Dim lListener As New Diagnostics.TextWriterTraceListener(lMessages)
+        Diagnostics.Trace.Listeners.Add(lListener)
+        Try
+            Assert.ThrowsAny(Of Exception)(Sub() lContext.ValueSource.LoadHierNodes(lObject, lObject.ActiveHierarchy, Nothing))
+        Finally
+            Diagnostics.Trace.Listeners.Remove(lListener)
+        End Try
+        Assert.Contains("Hierarchy NOPE", lMessages.ToString())
     End Sub
 
 End Class
