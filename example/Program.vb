@@ -26,5 +26,12 @@ Module Program
         lConditions.Add(New SelSelectionCondition With {.ObjName = "0CUSTOMER", .Sign = SELTSignType.Including, .Operator = SELTOperatorType.ContainsPattern, .LowValue = "10*", .PresentationFormat = SELTPresFormat.External})
         lSource.LoadSearchResults(lObject, lConditions, lObject.Attributes)
         Console.WriteLine("Search 10*: " & lSource.SearchResults.Count & " values")
+
+        Dim lHierContext As ISelContext = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0CUSTOMER", "CUBE1", "REGIONS", "", New DateTime(9999, 12, 31))
+        Dim lHierObject As ISelInfoObject = lHierContext.SelectionObject
+        lHierContext.ValueSource.LoadHierNodes(lHierObject, lHierObject.ActiveHierarchy, Nothing)
+        Dim lRoot As ISelHierNodeValue = lHierContext.ValueSource.HierNodeValues(0)
+        lHierContext.ValueSource.LoadChildNodes(lHierObject, lRoot, Nothing)
+        Console.WriteLine("Hierarchy REGIONS: " & lRoot.DisplayText & " has " & lRoot.Children.Count & " child nodes")
     End Sub
 End Module
