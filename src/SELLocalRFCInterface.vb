@@ -125,7 +125,31 @@ Public Class SELLocalRFCInterface
     End Sub
 
     Public Sub SAPVariablesGet(ByRef itParams As com.sap.bi.et.Communication.RZX0.RSZX_IPAR_VAR_GETTable, ByRef etParams As com.sap.bi.et.Communication.RZX0.RSZX_EPAR_VAR_GETTable, ByRef etValueVars As com.sap.bi.et.Communication.RZX0.RSZX_VARIABLESTable, ByRef etHNodeVars As com.sap.bi.et.Communication.RZX0.RSZX_VARIABLESTable, ByRef etHierVars As com.sap.bi.et.Communication.RZX0.RSZX_VARIABLESTable, ByRef etVersVars As com.sap.bi.et.Communication.RZX0.RSZX_VARIABLESTable, ByRef etDateVars As com.sap.bi.et.Communication.RZX0.RSZX_VARIABLESTable, ByRef eSubRc As Integer, ByVal iInitTables As Boolean) Implements ISelRFCInterface.SAPVariablesGet
-
+        ' The cache file of the characteristic keeps under "SAPVariablesGet" a data set with one
+        ' table a variable kind (VALUEVARS, HNODEVARS, HIERVARS, VERSVARS, DATEVARS), columns as
+        ' the RSZX_VARIABLES fields; a kind is read when itParams asks for it.
+        Dim lOutPut As String = ""
+        Dim lCache As New DataSet
+        GetOutPut(Nothing, lOutPut, Nothing, itParams.Item(0).CHANM, "SAPVariablesGet")
+        If lOutPut <> "" Then lCache.ReadXml(New StringReader(lOutPut))
+        etParams = New com.sap.bi.et.Communication.RZX0.RSZX_EPAR_VAR_GETTable
+        etValueVars = GetVariables(lCache, "VALUEVARS", itParams.Item(0).VALUEVARS)
+        etHNodeVars = GetVariables(lCache, "HNODEVARS", itParams.Item(0).HNODEVARS)
+        etHierVars = GetVariables(lCache, "HIERVARS", itParams.Item(0).HIERVARS)
+        etVersVars = GetVariables(lCache, "VERSVARS", itParams.Item(0).VERSVARS)
+        etDateVars = GetVariables(lCache, "DATEVARS", itParams.Item(0).DATEVARS)
+        eSubRc = 0
     End Sub
+
+    Private Function GetVariables(ByVal iCache As DataSet, ByVal iKind As String, ByVal iAsked As String) As com.sap.bi.et.Communication.RZX0.RSZX_VARIABLESTable
+        Dim lVariables As New com.sap.bi.et.Communication.RZX0.RSZX_VARIABLESTable
+        If iAsked <> "X" OrElse Not iCache.Tables.Contains(iKind) Then Return lVariables
+        For Each lRow As DataRow In iCache.Tables(iKind).Rows
+            Dim lField As Func(Of String, String) = Function(iName) If(lRow.Table.Columns.Contains(iName), lRow(iName).ToString, "")
+            lVariables.Add(New com.sap.bi.et.Communication.RZX0.RSZX_VARIABLES With {.VARUNIID = lField("VARUNIID"), .VNAM = lField("VNAM"), .TEXT = lField("TEXT"), _
+                .VPARSEL = lField("VPARSEL"), .CONTEXT_FREE = lField("CONTEXT_FREE"), .VPROCTP = lField("VPROCTP"), .FLAGR = lField("FLAGR")})
+        Next
+        Return lVariables
+    End Function
 
 End Class

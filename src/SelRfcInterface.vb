@@ -89,6 +89,7 @@ Public Class SelRfcInterface
         ' nonzero value passed in still raises the message box, so callers should pass 0.
         If CommunicationFactory.Connected Then
             CommunicationFactory.RZX0.rszxSingleInfoObjectGet(lIObjects, etCobPro, etIObjCmp, eSubRc)
+            If eSubRc = 0 Then eTextLong = etCobPro.Item(0).TXTLG
         End If
         If eSubRc <> 0 Then
             FillErrorObjectFromR3(lIsAllowed, eSubRc, Nothing, BExTextPool.R3Text("ID_SW_SINGLEIOBJ_GET", "Reading data for info object"))
