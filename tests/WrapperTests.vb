@@ -176,4 +176,48 @@ Public Class WrapperTests
         Next
     End Sub
 
+    ''' <summary>
+    ''' In a fresh current directory, writes the cache file of 0CUSTOMER at the relative path the code
+    ''' names (C:\SelectorCache\Cache_0CUSTOMER.xml: one file name under Mono, a folder C: with
+    ''' MONO_IOMAP=all), serving meta data, the value structure, the values and the variables.
+    ''' </summary>
+    <Fact>
+    Public Sub LocalCacheServesMetaDataValuesAndVariables()
+        CommunicationFactory.LogOff()
+        SELDataCache.ClearCache()
+        Dim lMeta = <PAGE><S_META_DATA><T_META_DATA><RSMD_RS_SX_METADATA><IOBJNM>0CUSTOMER</IOBJNM><IOBJ_TEXT>Customer</IOBJ_TEXT><ROLE>IOBJ</ROLE>
+                        <SX_TXTLG_EXISTS><T_SUPPORTED_SELOPTS><RALDB_OPTI>EQ</RALDB_OPTI></T_SUPPORTED_SELOPTS><SUPPORTS_RETURN>X</SUPPORTS_RETURN></SX_TXTLG_EXISTS>
+                    </RSMD_RS_SX_METADATA></T_META_DATA><T_READ_MODES><RSMD_RS_S_READ_MODE><READ_MODE>M</READ_MODE></RSMD_RS_S_READ_MODE></T_READ_MODES>
+                    <T_OTHER_METADATA><CHABASNM>0CUSTOMER</CHABASNM><F4QUERYEXEC>M</F4QUERYEXEC></T_OTHER_METADATA></S_META_DATA></PAGE>
+        Dim lStructure = <PAGE><T_DYNDATA_STRUCTURE>
+                             <RSMD_RS_SH_IOBJNM_POS><IOBJNM>0CUSTOMER</IOBJNM><ROLE>IOBJ</ROLE><PRSNT>INT</PRSNT><POSITION>1</POSITION></RSMD_RS_SH_IOBJNM_POS>
+                             <RSMD_RS_SH_IOBJNM_POS><IOBJNM>0CUSTOMER</IOBJNM><ROLE>IOBJ</ROLE><PRSNT>TXTLG</PRSNT><POSITION>2</POSITION></RSMD_RS_SH_IOBJNM_POS>
+                         </T_DYNDATA_STRUCTURE></PAGE>
+        Dim lValues = <PAGE><item><K>0000001000</K><T>Miller Limited</T></item><item><K>0000001001</K><T>Becker Trading GmbH</T></item></PAGE>
+        Dim lVariables = <VARIABLES><VALUEVARS><VARUNIID>VAR0001</VARUNIID><VNAM>ZCUST_EU</VNAM><TEXT>European customers</TEXT><VPROCTP>0</VPROCTP><FLAGR>1</FLAGR></VALUEVARS></VARIABLES>
+        Dim lCache = <Cache_0CUSTOMER><LoadInfoObject><OutPut><%= lMeta.ToString %></OutPut></LoadInfoObject>
+                         <LoadValues1><OutPut><%= lStructure.ToString %></OutPut></LoadValues1><LoadValues2><OutPut><%= lValues.ToString %></OutPut></LoadValues2>
+                         <SAPVariablesGet><OutPut><%= lVariables.ToString %></OutPut></SAPVariablesGet></Cache_0CUSTOMER>
+        Dim lDirectory As String = Environment.CurrentDirectory
+        Dim lTemp As String = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
+        Environment.CurrentDirectory = lTemp
+        Try
+            IO.Directory.CreateDirectory(IO.Path.Combine("C:", "SelectorCache"))
+            IO.File.WriteAllText("C:\SelectorCache\Cache_0CUSTOMER.xml", lCache.ToString)
+            Dim lSource As New SelGetMetaData(New SELLocalRFCInterface)
+            Dim lObject As ISelInfoObject = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0CUSTOMER").SelectionObject
+            lSource.LoadInfoObject("0CUSTOMER", lObject)
+            Assert.Equal("Customer", lObject.LongText)
+            lSource.LoadValues(lObject, Nothing, lObject.Attributes)
+            Assert.Equal({2, "Becker Trading GmbH"}, New Object() {lSource.Values.Count, lSource.Values(1).LongText})
+            lSource.LoadVariables(lObject)
+            Assert.Equal("ZCUST_EU", lSource.Variables(0).TechName)
+            Dim lMissing As ISelInfoObject = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0COUNTRY").SelectionObject
+            Assert.ThrowsAny(Of IO.IOException)(Function() lSource.LoadInfoObject("0COUNTRY", lMissing))
+        Finally
+            Environment.CurrentDirectory = lDirectory
+            IO.Directory.Delete(lTemp, True)
+        End Try
+    End Sub
+
 End Class
