@@ -18,7 +18,14 @@ Public Class WrapperTests
 
     ''' <summary>Runs a call on another thread; gives the title and text of the message box it shows (closed here), or Nothing.</summary>
     Friend Shared Function MessageShown(ByVal iCall As Action) As String()
-        Dim lThread As New Threading.Thread(Sub() iCall())
+        Dim lError As Exception = Nothing
+        Dim lThread As New Threading.Thread(Sub()
+                                                Try
+                                                    iCall()
+                                                Catch ex As Exception
+                                                    lError = ex
+                                                End Try
+                                            End Sub) With {.IsBackground = True}
         lThread.Start()
         Dim lShown As String() = Nothing
         While lThread.IsAlive AndAlso lShown Is Nothing
@@ -30,6 +37,7 @@ Public Class WrapperTests
             End If
         End While
         Assert.True(lThread.Join(10000))
+        If lError IsNot Nothing Then Throw lError
         Return lShown
     End Function
 
