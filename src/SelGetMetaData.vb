@@ -1049,7 +1049,7 @@ Public Class SelGetMetaData
         For Each lAttribute In iInfoObject.Attributes
             If lAttribute.Visible Then
                 iParameter.Add("ATTRIB_NAME", subscript, lAttribute.TechName)
-                iParameter.Add("PRSNT_TYPE", subscript, SELConvert.ToAbap(lAttribute.PresentationType, lAttribute.TextType))
+                iParameter.Add("PRSNT_TYPE", subscript, SELConvert.ToAbap(lAttribute.UserSetPresentationType, lAttribute.TextType))
 
                 subscript = subscript + 1
             End If
@@ -2605,11 +2605,11 @@ Public Class SelGetMetaData
     ''' <summary>
     ''' Appends the flag, parameter selection and sign of every non-Nil condition, the same
     ''' fields FillPersValueFilter sends. "MAT" with one such condition gives
-    ''' "MAT:&lt;flag&gt;:&lt;selection&gt;:&lt;sign&gt;". Without conditions the key is the
-    ''' bare TechName.
+    ''' "MAT:History:&lt;flag&gt;:&lt;selection&gt;:&lt;sign&gt;". Without conditions the key is
+    ''' "MAT:History", apart from LoadInfoObject's bare TechName.
     ''' </summary>
     Private Function CreateHistoryCacheKey(ByVal iInfoObject As ISelInfoObject, ByVal iSelConditions() As com.sap.bi.et.selector.api.SelPersFilterCondition) As String
-        Dim lCacheKey As String = iInfoObject.TechName
+        Dim lCacheKey As String = iInfoObject.TechName & ":History"
         If Not iSelConditions Is Nothing AndAlso iSelConditions.Length > 0 Then
             Dim i As Integer
             Dim selCondition As SelPersFilterCondition
@@ -2721,6 +2721,8 @@ Public Class SelGetMetaData
         Next
 
         pSelRFCInterface.SAPNetInterfaceGet(param.ToString, lReturnMessage, lReturnData, iInfoObject.TechName, "SaveHistory")
+        ' Cached history replies are outdated now.
+        SELDataCache.ClearCache()
     End Sub
 
     Public ReadOnly Property History() As com.sap.bi.et.selector.api.ISelPersonalValues Implements com.sap.bi.et.selector.api.ISelGetMetaData.History
