@@ -33,5 +33,22 @@ Module Program
         Dim lRoot As ISelHierNodeValue = lHierContext.ValueSource.HierNodeValues(0)
         lHierContext.ValueSource.LoadChildNodes(lHierObject, lRoot, Nothing)
         Console.WriteLine("Hierarchy REGIONS: " & lRoot.DisplayText & " has " & lRoot.Children.Count & " child nodes")
+
+        Dim lSelected As ISelFullSelectedValue = New SelSelectedValues().CreateSelectedValue()
+        lSelected.InfoObjectName = "0CUSTOMER"
+        lSelected.ValueLowExt = "1001"
+        lSelected.ValueOperator = "EQ"
+        lSelected.ValueSign = "I"
+        lSelected.LowFlag = SELTLowHighFlag.Value
+        lSource.LoadFavourites(lObject, Nothing)
+        lSource.Favourites.Add(SELConvert.ToPersonalValue(lSelected, False))
+        lSource.SaveFavourites(lObject)
+        lSource.LoadHistory(lObject, Nothing)
+        lSource.History.Insert(0, SELConvert.ToPersonalValue(lSelected, False))
+        lSource.SaveHistory(lObject)
+        Dim lFresh As ISelGetMetaData = New SelGetMetaData(New SelRfcInterface)
+        lFresh.LoadFavourites(lObject, Nothing)
+        lFresh.LoadHistory(lObject, Nothing)
+        Console.WriteLine("Favourites: " & lFresh.Favourites(0).DisplayText & "; history: " & lFresh.History(0).DisplayText)
     End Sub
 End Module
