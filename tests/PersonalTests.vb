@@ -87,6 +87,8 @@ Public Class PersonalTests
 
     <Fact>
     Public Sub SavedHistoryComeBackPastTheCacheAndPerHierarchy()
+        ' The metadata reply is cached first; the history must not be read from it.
+        mSource.LoadInfoObject("0CUSTOMER", mInfo)
         mSource.LoadHistory(mInfo, Nothing)
         mSource.History.Insert(0, Entry("1001"))
         mSource.History.Insert(0, Entry("1002"))
@@ -94,7 +96,7 @@ Public Class PersonalTests
         mSource.LoadHistory(mInfo, Nothing)
         Assert.Equal({"1002", "1001"}, Names(mSource.History))
 
-        Dim lHierarchy As New Hierarchy With {.TechName = "REGIONS"}
+        Dim lHierarchy As ISelHierarchy = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0CUSTOMER", "", "REGIONS", "", New DateTime(9999, 12, 31)).SelectionObject.ActiveHierarchy
         mSource.LoadHierHistory(mInfo, lHierarchy, Nothing)
         mSource.HierHistory.Insert(0, Entry("EUROPE", iHierarchy:="REGIONS"))
         mSource.SaveHierHistory(mInfo, lHierarchy)
@@ -124,6 +126,9 @@ Public Class PersonalTests
 
     <Fact>
     Public Sub SavedSettingsAreRestoredOnAFreshObject()
+        mSource.LoadInfoObject("0CUSTOMER", mInfo)
+        mInfo.Attributes(1).Visible = True
+        mInfo.Attributes(1).UserSetPresentationType = SELTPresentation.Key
         mInfo.UserSetReadMode = SELTReadMode.Dimension
         mInfo.MaxRows = 250
         mInfo.UserSetPresentationType = SELTPresentation.TextKey
@@ -132,30 +137,12 @@ Public Class PersonalTests
 
         Dim lInfo As ISelInfoObject = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0CUSTOMER").SelectionObject
         Dim lFresh As ISelGetMetaData = New SelGetMetaData(New SelRfcInterface)
+        lFresh.LoadInfoObject("0CUSTOMER", lInfo)
         lFresh.LoadSettings(lInfo)
+        Assert.Equal(SELTPresentation.Key, lInfo.Attributes("0CITY").UserSetPresentationType)
         Assert.Equal(SELTReadMode.Dimension, lInfo.UserSetReadMode)
         Assert.Equal(250, lInfo.MaxRows)
         Assert.Equal(SELTPresentation.TextKey, lInfo.UserSetPresentationType)
         Assert.Equal(SELTTextType.MediumText, lInfo.TextType)
     End Sub
-
-    ''' <summary>A hierarchy as a caller names it.</summary>
-    Private Class Hierarchy
-        Implements ISelHierarchy
-        Public Property HierId As String Implements ISelHierarchy.HierId
-        Public Property HierSID As String Implements ISelHierarchy.HierSID
-        Public Property HierSVER As String Implements ISelHierarchy.HierSVER
-        Public Property TechName As String Implements ISelHierarchy.TechName
-        Public Property Version As String Implements ISelHierarchy.Version
-        Public Property DateTo As String Implements ISelHierarchy.DateTo
-        Public Property DateToExt As String Implements ISelHierarchy.DateToExt
-        Public Property TextDate As String Implements ISelHierarchy.TextDate
-        Public Property TempHierValue As String Implements ISelHierarchy.TempHierValue
-        Public Property IsStandard As Boolean Implements ISelHierarchy.IsStandard
-        Public Property UseKeyDate As Boolean Implements ISelHierarchy.UseKeyDate
-        Public Property LongText As String Implements ISelTexts.LongText
-        Public Property MediumText As String Implements ISelTexts.MediumText
-        Public Property ShortText As String Implements ISelTexts.ShortText
-        Public ReadOnly Property DisplayText As String Implements ISelTexts.DisplayText
-    End Class
 End Class
