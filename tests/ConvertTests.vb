@@ -1,8 +1,120 @@
 Public Class ConvertTests
+    Private Shared Function Customer() As ISelInfoObject
+        Return SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0CUSTOMER").SelectionObject
+    End Function
+
+    Private Shared Function Parse(ByVal iText As String) As ISelFullSelectedValues
+        Return SELConvert.ToSelectedValues(iText, Customer())
+    End Function
+
     <Fact>
     Public Sub AbapPrimitivesRoundTrip()
         Assert.True(SELConvert.ToBoolean("X"))
         Assert.False(SELConvert.ToBoolean(" "))
         Assert.Equal("X", SELConvert.ToAbap(True))
+        Assert.Equal(-42, SELConvert.ToInteger("42-"))
+        Assert.Equal("42-", SELConvert.ToAbap(-42))
+        Assert.Equal("007", SELConvert.ToAbap(7, 3))
+        Assert.Equal(New Date(2026, 3, 1), SELConvert.ToDate("20260301"))
+        Assert.Equal("20260301", SELConvert.ToAbap(New Date(2026, 3, 1)))
+        Assert.Equal(Date.MinValue, SELConvert.ToDate("00000000"))
+        Assert.Equal(New TimeSpan(9, 30, 5), SELConvert.ToTime("093005"))
+        Assert.Equal("093005", SELConvert.ToAbap(New TimeSpan(9, 30, 5)))
+        Assert.Equal(New Date(2026, 3, 1), SELConvert.ToDateFormat("01032026", "ddMMyyyy"))
+        Assert.Equal("2026-03-01", SELConvert.ToDateString(New Date(2026, 3, 1), "yyyy-MM-dd"))
+    End Sub
+
+    <Fact>
+    Public Sub BadDateFallsBackToToday()
+        Assert.Equal(Date.Today, SELConvert.ToDateFormat("31022026", "ddMMyyyy"))
+        Assert.Equal(Date.Today, SELConvert.ToDateFormat(Nothing, "ddMMyyyy"))
+    End Sub
+
+    <Fact>
+    Public Sub CodeTablesRoundTrip()
+        For Each lCode As String In New String() {"EQ", "BT", "CP", "GE", "LE", "GT", "LT", "NE", "NB"}
+            Assert.Equal(lCode, SELConvert.ToAbap(SELConvert.ToOperatorType(lCode)))
+        Next
+        Assert.Equal(SELTSignType.Excluding, SELConvert.ToSignType("E"))
+        Assert.Equal("I", SELConvert.ToAbap(SELTSignType.Including))
+        Assert.Equal(SELTPersValFlag.HierNode, SELConvert.ToPersValFlag("3"))
+        Assert.Equal("2", SELConvert.ToAbap(SELTPersValFlag.Variable))
+        Assert.Equal("R", SELConvert.ToAbap(SELConvert.ToStartMode("R")))
+        Assert.Equal(SELTReadMode.Query, SELConvert.ToReadMode("Q"))
+        Assert.Equal("D", SELConvert.ToAbap(SELTReadMode.Dimension))
+        Assert.Equal(SELTPresFormat.LongText, SELConvert.ToPresentationFormat("TXTLG"))
+        Assert.Equal("EXT", SELConvert.ToAbap(SELTPresFormat.External))
+        Assert.Equal(SELTTextType.MediumText, SELConvert.ToTextType(SELConvert.ToPresentationFormat(SELTTextType.MediumText)))
+        Assert.Equal("3", SELConvert.ToAbap(SELConvert.ToVariableType("3")))
+        Assert.Equal(SELTParameterSelection.Interval, SELConvert.ToParameterSelection("I"))
+        Assert.Equal("M", SELConvert.ToAbap(SELConvert.ToParameterSelection("M")))
+        Assert.Equal(-1, CInt(SELConvert.ToOperatorType("XX")))
+        Dim lOps As SelAllowedOperators = SELConvert.ToAllowedOperators(New String() {"EQ", "CP", "XX"})
+        Assert.True(lOps.Equal AndAlso lOps.ContainsPattern)
+        Assert.False(lOps.Between Or lOps.NotEqual)
+        Assert.Equal("BT", SelOperator.GetSelOptOperatorType(New SelOperator(SELTOperatorType.Between).OperatorType))
+        Assert.Equal("Less Than", New SelOperator(SELTOperatorType.LessThan).DisplayText)
+    End Sub
+
+    <Fact>
+    Public Sub ReadModePolicyFallsBack()
+        Dim lModes() As BExSelectorDeSer_ReadMode = New BExSelectorDeSer_ReadMode(1) {}
+        lModes(0).READ_MODE = "M"
+        lModes(1).READ_MODE = "D"
+        Dim lObject As ISelInfoObject = Customer()
+        lObject.AllowedReadModes = SELConvert.ToAllowedReadModes(lModes)
+        Assert.Equal(New SELTReadMode() {SELTReadMode.MasterData, SELTReadMode.Dimension}, lObject.AllowedReadModes)
+        Assert.False(SELConvert.IsReadModeAllowed(lObject.AllowedReadModes, SELTReadMode.Query))
+        Assert.Equal(SELTReadMode.Query, SELConvert.ToCorrectReadMode(SELTReadMode.MasterData, SELTReadMode.Query))
+        Assert.Equal(SELTReadMode.MasterData, SELConvert.ToCorrectReadMode(SELTReadMode.MasterData, SELTReadMode.Default))
+        SELConvert.SetReadMode(lObject, SELTReadMode.Query)
+        Assert.Equal(SELTReadMode.Dimension, lObject.ReadMode)
+        SELConvert.SetReadMode(lObject, SELTReadMode.Planning)
+        Assert.Equal(SELTReadMode.MasterData, lObject.ReadMode)
+        SELConvert.SetUserReadMode(lObject, SELTReadMode.Query)
+        Assert.Equal(SELTReadMode.MasterData, lObject.UserSetReadMode)
+        lObject.InfoProviderName = "CUBE1"
+        SELConvert.SetUserReadMode(lObject, SELTReadMode.Query)
+        Assert.Equal(SELTReadMode.Dimension, lObject.UserSetReadMode)
+        SELConvert.SetUserReadMode(lObject, SELTReadMode.Attributes)
+        Assert.Equal(SELTReadMode.Default, lObject.UserSetReadMode)
+    End Sub
+
+    <Fact>
+    Public Sub PresentationTextsValuesAndImages()
+        Dim lPresentation As SELTPresentation
+        Dim lTextType As SELTTextType
+        SELConvert.ToPresentationType("C", lPresentation, lTextType)
+        Assert.Equal(SELTPresentation.TextKey, lPresentation)
+        Assert.Equal(SELTTextType.MediumText, lTextType)
+        Assert.Equal("C", SELConvert.ToAbap(lPresentation, lTextType))
+        Assert.Equal("1", SELConvert.ToAbap(SELTPresentation.Text, SELTTextType.Default))
+        Dim lRange As ISelFullSelectedValue = Parse("A-C")(0)
+        lRange.ValueLowText = "Alpha"
+        lRange.ValueHighText = "Gamma"
+        Assert.Equal("A-C[Alpha;Gamma]", SELConvert.ToPresentationValue(lRange, SELTPresentation.KeyText))
+        lRange.ValueOperator = "EQ"
+        Assert.Equal("Alpha[A]", SELConvert.ToPresentationValue(lRange, SELTPresentation.TextKey))
+        Assert.Equal("A[Alpha]C[Gamma]", SELConvert.ToPresentationInterval(lRange, SELTPresentation.KeyText))
+        Assert.Equal("Alpha:Gamma", SELConvert.ToPresentationInterval(lRange, SELTPresentation.Text))
+        Assert.False(String.IsNullOrEmpty(SELConvert.ToScreenPresentationText(SELTPresentation.Key)))
+        Assert.False(String.IsNullOrEmpty(SELConvert.ToScreenPresentationFormat(SELTPresFormat.LongText)))
+        Assert.Equal("", SELConvert.ToScreenPresentationFormat(SELTPresFormat.SID))
+        Assert.Equal(30, SELConvert.ToImageIndex(SELTOperatorType.Between))
+        Assert.Equal(20, SELConvert.ToImageIndex(SELTOperatorType.NotBetween))
+        Assert.Equal(32, SELConvert.ToVarImageIndex(SELTOperatorType.LessThan))
+        Assert.True(SELConvert.ToVarOffsetAllowed("NUMC"))
+        Assert.False(SELConvert.ToVarOffsetAllowed("CURR"))
+    End Sub
+
+    <Fact>
+    Public Sub CollectionKeysFollowTheirFields()
+        Dim lValue As ISelFullSelectedValue = Parse("!>=5")(0)
+        Assert.Equal("5:5::::::GE::", SELConvert.ToSelectedValueKey(lValue))
+        Dim lHierarchies As ISelHierarchies = Customer().Hierarchies
+        Assert.Equal("REGIONS||99991231", SELConvert.ToHierarchyKey(lHierarchies.CreateHierarchy("REGIONS", "", "99991231")))
+        Dim lPersonal As ISelPersonalValue = SELConvert.ToPersonalValue(lValue, False)
+        Assert.Equal("0CUSTOMER|3|1|5|1||0|!FLATLIST|", SELConvert.ToPersonalValueKey(lPersonal))
+        Assert.Equal("!FLATLIST", SELConvert.ToHierName(" "))
     End Sub
 End Class
