@@ -13,6 +13,10 @@ Public Class SelHierValue
   Private pTechName As String
   ''' <summary>Display text of hierarchy node (Descriptive name of dimension member).</summary>
   Private pDisplayText As String
+  Private pTexts As New SelTextObject
+  Private pNodeIObjName As String
+  Private pChildren As ISelSelectionValues
+  Private pIsLeafNode As Boolean
 #End Region
 
 #Region "Construction / Destruction"
@@ -84,61 +88,60 @@ Public Class SelHierValue
 
   Public Property Children() As ISelSelectionValues Implements ISelSelectionValue.Children
     Get
-
+      Return pChildren
     End Get
     Set(ByVal Value As ISelSelectionValues)
-
+      pChildren = Value
     End Set
   End Property
 
 
   Public Property NodeIObjName() As String Implements ISelSelectionValue.NodeIObjName
     Get
-
+      Return pNodeIObjName
     End Get
     Set(ByVal Value As String)
-
+      pNodeIObjName = Value
     End Set
   End Property
 
 
   Public Property LongText() As String Implements ISelSelectionValue.LongText
     Get
-
+      Return pDisplayText
     End Get
     Set(ByVal Value As String)
-
+      pDisplayText = Value
     End Set
   End Property
 
 
   Public Property MediumText() As String Implements ISelSelectionValue.MediumText
     Get
-
+      Return pTexts.MediumText
     End Get
     Set(ByVal Value As String)
-
+      pTexts.MediumText = Value
     End Set
   End Property
 
 
   Public Property ShortText() As String Implements ISelSelectionValue.ShortText
     Get
-
+      Return pTexts.ShortText
     End Get
     Set(ByVal Value As String)
-
+      pTexts.ShortText = Value
     End Set
   End Property
 
 
   Public Property IsLeafNode() As Boolean Implements ISelSelectionValue.IsLeafNode
     Get
-      ' Always reports False, whatever value is assigned.
-      Return False
+      Return pIsLeafNode
     End Get
     Set(ByVal Value As Boolean)
-
+      pIsLeafNode = Value
     End Set
   End Property
 #End Region

@@ -354,11 +354,15 @@ Friend Class SelInfoObject
   End Property
 
   Public Function AddAttribute(ByVal iAttribute As ISelAttribute) As Boolean Implements ISelInfoObject.AddAttribute
+    Dim lCount As Integer = pAttributes.Count
     pAttributes.Add(CType(iAttribute, SelAttribute))
+    Return pAttributes.Count > lCount
   End Function
 
   Public Function AddHierarchy(ByVal iHierarchy As ISelHierarchy) As Boolean Implements ISelInfoObject.AddHierarchy
+    Dim lCount As Integer = pHierarchies.Count
     pHierarchies.Add(CType(iHierarchy, SelHierarchy))
+    Return pHierarchies.Count > lCount
   End Function
 
   Public Property AllowRestrictions() As Boolean Implements com.sap.bi.et.selector.api.ISelInfoObject.AllowRestrictions
@@ -410,10 +414,11 @@ Friend Class SelInfoObject
   End Property
 
   Public Function CreateAttribute() As ISelAttribute Implements com.sap.bi.et.selector.api.ISelInfoObject.CreateAttribute
+    Return New SelAttribute(String.Empty)
   End Function
 
   Public Function CreateHierarchy() As ISelHierarchy Implements com.sap.bi.et.selector.api.ISelInfoObject.CreateHierarchy
-    Return Nothing
+    Return pHierarchies.CreateHierarchy(Nothing, Nothing, Nothing)
   End Function
 
   Public Property DisplayType() As SELTDisplayType Implements com.sap.bi.et.selector.api.ISelInfoObject.DisplayType

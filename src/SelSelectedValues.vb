@@ -79,7 +79,20 @@ Partial Public Class SelSelectedValues
   End Function
 
   Overloads Function Add(ByVal iTechName As String, ByVal iLongText As String) As Boolean Implements ISelFullSelectedValues.Add
-
+    Dim lValue As New SelSelectedValue
+    Dim lCount As Integer = Count
+    With lValue
+      .ValueLowExt = iTechName
+      .ValueLowExtNC = iTechName
+      .ValueLowInt = iTechName
+      .ValueLowIntNC = iTechName
+      .ValueLowText = iLongText
+      .ValueOperator = SELConvert.ToAbap(SELTOperatorType.Equal)
+      .ValueSign = SELConvert.ToAbap(SELTSignType.Including)
+      .LowFlag = SELTLowHighFlag.Value
+    End With
+    Add(lValue)
+    Return Count > lCount
   End Function
 
   Public Overloads Function Contains(ByVal iKey As String) As Boolean Implements ISelFullSelectedValues.Contains

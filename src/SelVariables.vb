@@ -82,7 +82,9 @@ Class SelVariables
     ''' an error.
     ''' </summary>
     Public Function Add1(ByVal iVariable As ISelVariable) As Boolean Implements ISelVariables.Add
+        Dim lCount As Integer = Count
         Add(CType(iVariable, SelVariable))
+        Return Count > lCount
     End Function
 
     Private ReadOnly Property ItemBase(ByVal iIndex As Integer) As ISelVariable Implements ISelVariables.Item

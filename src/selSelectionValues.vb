@@ -35,6 +35,8 @@ Friend Class SelSelectionValues
         ' Unfiltered view over the table. Count reads it, so Count follows table rows, not
         ' base entries.
         pDataView = New DataView(pDataTable)
+        If iPrimaryKeyColumnName = "" Then iPrimaryKeyColumnName = iSelColumnNames.ExtColumnName
+        If pDataTable.Columns.Contains(iPrimaryKeyColumnName) Then pDataTable.PrimaryKey = New DataColumn() {pDataTable.Columns(iPrimaryKeyColumnName)}
 
     End Sub
 
