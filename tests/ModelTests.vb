@@ -134,4 +134,28 @@ Public Class ModelTests
         lObject.Hierarchies.Clear()
         Assert.Equal(0, lObject.Hierarchies.Count)
     End Sub
+
+    <Fact>
+    Public Sub BackendFedCollections()
+        Backend.Connect()
+        Dim lContext As ISelContext = Context()
+        Dim lObject As ISelInfoObject = lContext.SelectionObject
+        Dim lSource As ISelGetMetaData = lContext.ValueSource
+        lSource.LoadInfoObject("0CUSTOMER", lObject)
+        Assert.NotNull(SELDataCache.GetValue("0CUSTOMER"))
+        lSource.LoadValues(lObject, Nothing, lObject.Attributes, True)
+        Dim lValues As ISelSelectionValues = lSource.Values
+        Assert.True(lValues.Count > 0)
+        Assert.True(lValues.Contains("1001"))
+        Assert.Equal("Becker Trading GmbH", lValues("1001").LongText)
+        Assert.Equal("0000001001", lValues("1001").InternalValue)
+        lSource.LoadVariables(lObject)
+        Assert.True(lSource.Variables.Count > 0)
+        lSource.LoadHierarchies("0CUSTOMER", lObject.Hierarchies)
+        Dim lHierarchy As ISelHierarchy = lObject.Hierarchies(0)
+        lSource.LoadHierNodes(lObject, lHierarchy, Nothing, True)
+        Assert.True(lSource.HierNodeValues.Count > 0)
+        SELDataCache.ClearCache()
+        Assert.Null(SELDataCache.GetValue("0CUSTOMER"))
+    End Sub
 End Class
