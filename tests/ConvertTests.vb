@@ -117,4 +117,67 @@ Public Class ConvertTests
         Assert.Equal("0CUSTOMER|3|1|5|1||0|!FLATLIST|", SELConvert.ToPersonalValueKey(lPersonal))
         Assert.Equal("!FLATLIST", SELConvert.ToHierName(" "))
     End Sub
+
+    <Fact>
+    Public Sub TypedTextBecomesSelections()
+        Dim lValues As ISelFullSelectedValues = Parse("1000;1001-1003;!1005;10*;>=7;<3;>8;<=9;;")
+        Assert.Equal(8, lValues.Count)
+        Dim lExpected() As String = {"I EQ 1000 ", "I BT 1001 1003", "E EQ 1005 ", "I CP 10* ", "I GE 7 ", "I LT 3 ", "I GT 8 ", "I LE 9 "}
+        For i As Integer = 0 To lExpected.Length - 1
+            Dim lValue As ISelFullSelectedValue = lValues(i)
+            Assert.Equal(lExpected(i), lValue.ValueSign & " " & lValue.ValueOperator & " " & lValue.ValueLowInt & " " & lValue.ValueHighInt)
+            Assert.Equal("0CUSTOMER", lValue.InfoObjectName)
+        Next
+        Assert.Equal("A-1|B-2", Parse("{a-1}-{b-2}")(0).ValueLowExt & "|" & Parse("{a-1}-{b-2}")(0).ValueHighExt)
+        Assert.Equal("A-1", Parse("{a-1}")(0).ValueLowExt)
+        Assert.Equal("BT", Parse("A–B")(0).ValueOperator)
+        Assert.Equal(0, Parse("  ").Count)
+    End Sub
+
+    <Fact>
+    Public Sub MalformedEntriesAndRangeWithoutHigh()
+        Dim lOpen As ISelFullSelectedValue = Parse("5-")(0)
+        Assert.Equal("BT", lOpen.ValueOperator)
+        Assert.Equal("", lOpen.ValueHighExt)
+        Dim lBang As ISelFullSelectedValue = Parse("!")(0)
+        Assert.Equal("I", lBang.ValueSign)
+        Assert.Equal("!", lBang.ValueLowExt)
+        Assert.Equal("<5", SELConvert.ToSelectedValues("<5", Customer(), ";", True)(0).ValueLowExt)
+        Dim lLow As ISelFullSelectedValue = Parse("1001")(0)
+        Dim lRange As ISelFullSelectedValue = SELConvert.ToSelectedValue(lLow, Nothing, SELTOperatorType.Between)
+        Assert.Equal("1001", lRange.ValueHighInt)
+        Assert.Throws(Of Exception)(Function() SELConvert.ToPersonalValue(lLow, Nothing, False, SELTOperatorType.Between))
+    End Sub
+
+    <Fact>
+    Public Sub SelectedValueOverloads()
+        Dim lObject As ISelInfoObject = Customer()
+        Dim lHierarchy As ISelHierarchy = lObject.Hierarchies.CreateHierarchy("REGIONS", "", "99991231")
+        Dim lPattern As ISelFullSelectedValue = SELConvert.ToSelectedValue(Parse("AB")(0), Nothing, SELTOperatorType.ContainsPattern)
+        Assert.Equal("AB*|CP|!FLATLIST", lPattern.ValueLowExt & "|" & lPattern.ValueOperator & "|" & lPattern.HierName)
+        Dim lDate As ISelFullSelectedValue = SELConvert.ToSelectedValue(New Date(2026, 1, 2), "0CALDAY", SELTOperatorType.LessEqual, SELTSignType.Excluding)
+        Assert.Equal("02.01.2026|20260102|LE|E", lDate.ValueLowExt & "|" & lDate.ValueLowInt & "|" & lDate.ValueOperator & "|" & lDate.ValueSign)
+    End Sub
+
+    <Fact>
+    Public Sub HierarchyNodesBecomeSelectionsAndPersonalValues()
+        Backend.Connect()
+        Dim lContext As ISelContext = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0CUSTOMER")
+        Dim lObject As ISelInfoObject = lContext.SelectionObject
+        lContext.ValueSource.LoadInfoObject("0CUSTOMER", lObject)
+        lContext.ValueSource.LoadHierarchies("0CUSTOMER", lObject.Hierarchies)
+        Dim lHierarchy As ISelHierarchy = lObject.Hierarchies(0)
+        lContext.ValueSource.LoadHierNodes(lObject, lHierarchy, Nothing, True)
+        Dim lNode As ISelHierNodeValue = lContext.ValueSource.HierNodeValues(0)
+        Dim lSelected As ISelFullSelectedValue = SELConvert.ToSelectedValue(lNode, lHierarchy, lObject, SELTOperatorType.Equal, SELTSignType.Excluding)
+        Assert.Equal(lHierarchy.TechName & "|" & lNode.TechName & "|E", lSelected.HierName & "|" & lSelected.ValueLowExt & "|" & lSelected.ValueSign)
+        Dim lPersonal As ISelPersonalValue = SELConvert.ToHierPersonalValue(lNode, lHierarchy, "0CUSTOMER")
+        Assert.Equal(SELTPersValFlag.HierNode, lPersonal.LowFlag)
+        Dim lBack As ISelFullSelectedValue = SELConvert.ToSelectedValue(lPersonal, lObject, lHierarchy)
+        Assert.Equal(lSelected.ValueLowInt & "|" & lSelected.HierName, lBack.ValueLowInt & "|" & lBack.HierName)
+        Assert.Equal(SELTPersValFlag.HierNode, SELConvert.ToPersonalValue(lBack, False).LowFlag)
+        Dim lPicked As ISelFullSelectedValue = SELConvert.ToSelectedValue(New SelHierValue With {.TechName = "1001", .NodeIObjName = "0CUSTOMER"}, lHierarchy, lObject)
+        Assert.Equal(SELTLowHighFlag.InfoObject, lPicked.HighFlag)
+        Assert.Equal(lSelected.HierName, SELConvert.ToSelectedValue(lNode, lSelected, lObject).HierName)
+    End Sub
 End Class

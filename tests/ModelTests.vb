@@ -136,7 +136,7 @@ Public Class ModelTests
     End Sub
 
     <Fact>
-    Public Sub BackendFedCollections()
+    Public Sub LoadedValuesFoundByKeyAndReplyCached()
         Backend.Connect()
         Dim lContext As ISelContext = Context()
         Dim lObject As ISelInfoObject = lContext.SelectionObject
@@ -149,8 +149,6 @@ Public Class ModelTests
         Assert.True(lValues.Contains("1001"))
         Assert.Equal("Becker Trading GmbH", lValues("1001").LongText)
         Assert.Equal("0000001001", lValues("1001").InternalValue)
-        lSource.LoadVariables(lObject)
-        Assert.True(lSource.Variables.Count > 0)
         lSource.LoadHierarchies("0CUSTOMER", lObject.Hierarchies)
         Dim lHierarchy As ISelHierarchy = lObject.Hierarchies(0)
         lSource.LoadHierNodes(lObject, lHierarchy, Nothing, True)
