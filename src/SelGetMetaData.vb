@@ -3428,7 +3428,7 @@ Public Class SelGetMetaData
         Next
 
         pSelRFCInterface.SAPNetInterfaceGet(param.ToString, lReturnMessage, lReturnData, iInfoObject.TechName, "ValidateHierSelections")
-
+        Me.FillValidatedHierNodeValues(lReturnMessage, iInfoObject, Nothing, cSelValues)
     End Sub
 
     Public Sub ValidateInputString(ByVal iStringValue As String, ByVal iInfoObject As com.sap.bi.et.selector.api.ISelInfoObject, ByVal iHierarchy As com.sap.bi.et.selector.api.ISelHierarchy, ByRef eSelValues As com.sap.bi.et.selector.api.ISelFullSelectedValues, ByRef eErrorValues As com.sap.bi.et.selector.api.ISelFullSelectedValues, ByRef eErrorString As String) Implements com.sap.bi.et.selector.api.ISelGetMetaData.ValidateInputString
@@ -3466,7 +3466,7 @@ Public Class SelGetMetaData
     End Sub
 
     Public Sub ValidateVariableValues(ByVal iVariables As com.sap.bi.et.selector.api.ISelVariables, ByVal iInfoObject As com.sap.bi.et.selector.api.ISelInfoObject, ByRef eSelValues As com.sap.bi.et.selector.api.ISelFullSelectedValues) Implements com.sap.bi.et.selector.api.ISelGetMetaData.ValidateVariableValues
-
+        Me.GetValuesForVariables(iInfoObject, iVariables, eSelValues)
     End Sub
 
 

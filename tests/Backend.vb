@@ -6,6 +6,6 @@ Imports com.sap.bi.et.Communication
 Friend Module Backend
     Public Sub Connect()
         SELDataCache.ClearCache()
-        CommunicationFactory.Connect(IO.Path.Combine(IO.Path.GetDirectoryName(GetType(Backend).Assembly.Location), "data.xml"))
+        CommunicationFactory.Connect(IO.Path.Combine(IO.Path.GetDirectoryName(New Uri(GetType(Backend).Assembly.CodeBase).LocalPath), "data.xml"))
     End Sub
 End Module
