@@ -19,7 +19,7 @@ Public Class VariableTests
         Assert.Equal(SELTParameterSelection.MultipleSingle, lVariables("VAR0001").ParameterSelection)
         Assert.True(lVariables("VAR0001").IsContextFree)
         Assert.Equal("European customers", lVariables("VAR0001").DisplayText)
-        Assert.False(lVariables.Contains(lContext.ValueSource.CreateNewVariable().Uid & ""))
+        Assert.Null(lContext.ValueSource.CreateNewVariable().TechName)
 
         SELDataCache.ClearCache()
         SELContextFactory.ContextQDIsFilterArea = True
@@ -89,5 +89,37 @@ Public Class VariableTests
         Dim lValues As ISelFullSelectedValues = SELConvert.ToSelectedValues("0000001003;9999", lContext.SelectionObject)
         DirectCast(lContext.ValueSource, SelGetMetaData).ValidateSelections(lContext.SelectionObject, lValues)
         Assert.Equal({"IEQ0000001003||Rossi Costruzioni SpA"}, Keys(lValues))
+    End Sub
+
+    <Fact>
+    Public Sub LoadVariablesOfUnknownCharacteristicShowsBackendErrorAndThrows()
+        Backend.Connect()
+        Dim lContext As SelContext = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "ZUNKNOWN")
+        Dim lError As Exception = Nothing
+        Dim lThread As New Threading.Thread(Sub()
+                                                Try
+                                                    lContext.ValueSource.LoadVariables(lContext.SelectionObject)
+                                                Catch ex As Exception
+                                                    lError = ex
+                                                End Try
+                                            End Sub)
+        lThread.Start()
+        Dim lShown As Boolean = False
+        ' The library shows the backend's message in a modal box on the calling thread; close it.
+        For lWait As Integer = 1 To 100
+            If lThread.Join(100) Then Exit For
+            For Each lForm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(f) f.IsHandleCreated AndAlso f.Text = "Reading Variables").ToArray()
+                lShown = True
+                lForm.BeginInvoke(New Action(AddressOf lForm.Close))
+            Next
+        Next
+        If TypeOf lError Is TypeInitializationException Then
+            ' Mono's WinForms found no display: the box failed to open inside the error report.
+            Assert.Contains("FillErrorObjectFromR3", lError.StackTrace)
+        Else
+            Assert.True(lShown)
+            Assert.IsType(Of SelSelectorException)(lError)
+        End If
+        Assert.Null(lContext.ValueSource.Variables)
     End Sub
 End Class
