@@ -96,30 +96,10 @@ Public Class VariableTests
         Backend.Connect()
         Dim lContext As SelContext = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "ZUNKNOWN")
         Dim lError As Exception = Nothing
-        Dim lThread As New Threading.Thread(Sub()
-                                                Try
-                                                    lContext.ValueSource.LoadVariables(lContext.SelectionObject)
-                                                Catch ex As Exception
-                                                    lError = ex
-                                                End Try
-                                            End Sub)
-        lThread.Start()
-        Dim lShown As Boolean = False
-        ' The library shows the backend's message in a modal box on the calling thread; close it.
-        For lWait As Integer = 1 To 100
-            If lThread.Join(100) Then Exit For
-            For Each lForm As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form).Where(Function(f) f.IsHandleCreated AndAlso f.Text = "Reading Variables").ToArray()
-                lShown = True
-                lForm.BeginInvoke(New Action(AddressOf lForm.Close))
-            Next
-        Next
-        If TypeOf lError Is TypeInitializationException Then
-            ' Mono's WinForms found no display: the box failed to open inside the error report.
-            Assert.Contains("FillErrorObjectFromR3", lError.StackTrace)
-        Else
-            Assert.True(lShown)
-            Assert.IsType(Of SelSelectorException)(lError)
-        End If
+        Dim lShown As String() = WrapperTests.MessageShown(Sub() lContext.ValueSource.LoadVariables(lContext.SelectionObject), lError)
+        Assert.Equal("Reading Variables", lShown(0))
+        Assert.Contains("ZUNKNOWN", lShown(1))
+        Assert.IsType(Of SelSelectorException)(lError)
         Assert.Null(lContext.ValueSource.Variables)
     End Sub
 End Class

@@ -16,8 +16,11 @@ Public Class WrapperTests
         CommunicationFactory.Connect(lFile)
     End Sub
 
-    ''' <summary>Runs a call on another thread; gives the title and text of the message box it shows (closed here), or Nothing.</summary>
-    Friend Shared Function MessageShown(ByVal iCall As Action) As String()
+    ''' <summary>
+    ''' Runs a call on another thread; gives the title and text of the message box it shows (closed
+    ''' here), or Nothing, and what the call threw.
+    ''' </summary>
+    Friend Shared Function MessageShown(ByVal iCall As Action, Optional ByRef eError As Exception = Nothing) As String()
         Dim lError As Exception = Nothing
         Dim lThread As New Threading.Thread(Sub()
                                                 Try
@@ -37,7 +40,7 @@ Public Class WrapperTests
             End If
         End While
         Assert.True(lThread.Join(10000))
-        If lError IsNot Nothing Then Throw lError
+        eError = lError
         Return lShown
     End Function
 
@@ -145,7 +148,9 @@ Public Class WrapperTests
     Public Sub FailingWrapperShowsTheBackendMessage()
         Backend.Connect()
         Dim lSubRc As Integer
-        Dim lShown As String() = MessageShown(Sub() SelRfcInterface.SAPSingleInfoObjectGet("0NOTHING", "A", "", Nothing, Nothing, lSubRc))
+        Dim lError As Exception = Nothing
+        Dim lShown As String() = MessageShown(Sub() SelRfcInterface.SAPSingleInfoObjectGet("0NOTHING", "A", "", Nothing, Nothing, lSubRc), lError)
+        Assert.Null(lError)
         Assert.Equal({"Reading data for info object", "Characteristic 0NOTHING does not exist"}, lShown)
         Assert.Equal(1, lSubRc)
     End Sub
