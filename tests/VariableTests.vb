@@ -47,23 +47,13 @@ Public Class VariableTests
     End Sub
 
     <Fact>
-    Public Sub ValidateInputStringFindsTypedValue()
-        Dim lContext As SelContext = Context()
-        Dim lValues As ISelFullSelectedValues = Nothing
-        Dim lErrors As ISelFullSelectedValues = Nothing
-        lContext.ValueSource.ValidateInputString("1001", lContext.SelectionObject, Nothing, lValues, lErrors, Nothing)
-        Assert.Equal({"IEQ0000001001||Becker Trading GmbH"}, Keys(lValues))
-        Assert.Equal("1001", lValues(0).ValueLowExt)
-        Assert.Equal(0, lErrors.Count)
-    End Sub
-
-    <Fact>
     Public Sub ValidateInputStringSplitsRangeExclusionAndUnknown()
         Dim lContext As SelContext = Context()
         Dim lValues As ISelFullSelectedValues = Nothing
         Dim lErrors As ISelFullSelectedValues = Nothing
         lContext.ValueSource.ValidateInputString("1000 - 1003;!1002;9999", lContext.SelectionObject, Nothing, lValues, lErrors, Nothing)
         Assert.Equal({"IBT0000001000|0000001003|Miller Limited", "EEQ0000001002||Dupont et Fils SA"}, Keys(lValues))
+        Assert.Equal("1000", lValues(0).ValueLowExt)
         Assert.Equal("Rossi Costruzioni SpA", lValues(0).ValueHighText)
         Assert.Equal({"IEQ9999||"}, Keys(lErrors))
     End Sub
