@@ -50,5 +50,17 @@ Module Program
         lFresh.LoadFavourites(lObject, Nothing)
         lFresh.LoadHistory(lObject, Nothing)
         Console.WriteLine("Favourites: " & lFresh.Favourites(0).DisplayText & "; history: " & lFresh.History(0).DisplayText)
+
+        lSource.LoadVariables(lObject)
+        Console.WriteLine("Variables: " & lSource.Variables.Count & ", first " & lSource.Variables(0).TechName)
+        Dim lValid As ISelFullSelectedValues = Nothing
+        Dim lUnknown As ISelFullSelectedValues = Nothing
+        lSource.ValidateInputString("1000 - 1003;!1002;9999", lObject, Nothing, lValid, lUnknown, Nothing)
+        For Each lValue As ISelFullSelectedValue In lValid
+            Console.WriteLine("  valid " & lValue.ValueSign & lValue.ValueOperator & " " & lValue.ValueLowExt & " " & lValue.ValueLowText)
+        Next
+        For Each lValue As ISelFullSelectedValue In lUnknown
+            Console.WriteLine("  unknown " & lValue.ValueLowExt)
+        Next
     End Sub
 End Module

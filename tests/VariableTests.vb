@@ -20,6 +20,10 @@ Public Class VariableTests
         Assert.True(lVariables("VAR0001").IsContextFree)
         Assert.Equal("European customers", lVariables("VAR0001").DisplayText)
         Assert.Null(lContext.ValueSource.CreateNewVariable().TechName)
+        Dim lChosen As ISelVariables = lVariables.CreateVariables()
+        Assert.True(lChosen.Add(lVariables("VAR0003")))
+        Assert.False(lChosen.Add(lVariables("VAR0003")))
+        Assert.Equal("ZCUST_HIER", lChosen(0).TechName)
 
         SELDataCache.ClearCache()
         SELContextFactory.ContextQDIsFilterArea = True
