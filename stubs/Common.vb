@@ -1,7 +1,6 @@
 ' Stand-in for the outside assembly of common services (namespace ...common and ...common.BExMsg):
 ' the request parameter list and the message classes the library calls. Messages are written to
 ' System.Diagnostics.Trace instead of a dialog, so that a run never waits on one.
-Imports System.Text
 
 Namespace com.sap.bi.et.common
 

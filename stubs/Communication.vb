@@ -2,7 +2,6 @@
 ' factory, the server connection, the text pool, documentation links, XML file services and the
 ' backend's exception. The connection hands every call to SelectorBackend (SelectorBackend*.vb),
 ' the stand-in for the remote reporting backend.
-Imports System.Text.RegularExpressions
 
 Namespace com.sap.bi.et.Communication
 

@@ -5,7 +5,6 @@
 ' GET_CHILD_NODES (which names no hierarchy) reads the one opened last. The rest node holds the
 ' characteristic's values that no node of the hierarchy carries. GET_VALUES_FOR_TEMP_HIER lists
 ' the time characteristics a temporal hierarchy join can use (only when HIETJOINFL is set).
-Imports System.Text.RegularExpressions
 
 Namespace com.sap.bi.et.Communication
 

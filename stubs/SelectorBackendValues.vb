@@ -1,8 +1,6 @@
 ' Stand-in for the remote reporting backend: answers meta data, value structure, values and fetch.
 ' Part of SelectorBackend (see SelectorBackend.vb for the data it answers from). A compound's value
 ' of a characteristic value is kept like an attribute's, in ATTRVALUE.
-Imports System.Globalization
-Imports System.Text.RegularExpressions
 
 Namespace com.sap.bi.et.Communication
 

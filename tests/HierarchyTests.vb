@@ -1,5 +1,3 @@
-Imports System.Windows.Forms
-
 ''' <summary>Hierarchies, their nodes, node search and hierarchies or temporary-hierarchy values listed as values.</summary>
 Public Class HierarchyTests
 

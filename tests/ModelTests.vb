@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.Windows.Forms
-
 Public Class ModelTests
     <Fact>
     Public Sub LocalImagesOpenWithTheirImages()

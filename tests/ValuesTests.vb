@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports com.sap.bi.et.Communication
 
 ''' <summary>Contexts, characteristic metadata, values and value search, through a context's value source.</summary>

@@ -1,4 +1,3 @@
-Imports System.Windows.Forms
 Imports com.sap.bi.et.Communication
 Imports com.sap.bi.et.Communication.RZX0
 
