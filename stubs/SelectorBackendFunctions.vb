@@ -59,20 +59,7 @@ Namespace com.sap.bi.et.Communication
         End Function
 
         Private Shared Function Matches(ByVal iKey As String, ByVal iOption As RSZX_SELOPT) As Boolean
-            Dim lLow As Integer = String.CompareOrdinal(iKey, iOption.LOW)
-            Dim lHigh As Integer = String.CompareOrdinal(iKey, iOption.HIGH)
-            Select Case iOption.OPTION
-                Case "EQ" : Return lLow = 0
-                Case "NE" : Return lLow <> 0
-                Case "GT" : Return lLow > 0
-                Case "GE" : Return lLow >= 0
-                Case "LT" : Return lLow < 0
-                Case "LE" : Return lLow <= 0
-                Case "BT" : Return lLow >= 0 AndAlso lHigh <= 0
-                Case "NB" : Return lLow < 0 OrElse lHigh > 0
-                Case "CP" : Return iKey Like iOption.LOW.Replace("+", "?")
-                Case Else : Throw New BackendError("Option " & iOption.OPTION & " is not known")
-            End Select
+            Return Matches(iKey, iOption.OPTION, iOption.LOW, iOption.HIGH)
         End Function
 
         ''' <summary>The nodes of a hierarchy of the characteristic down to LEVEL (the root is level 1; 0: all levels).</summary>

@@ -109,7 +109,7 @@ Namespace com.sap.bi.et.Communication
                 Dim lLow As DataRow = ExternalValue(lObject, lEntry)
                 Dim lHighRow As DataRow = If(lOption = "BT", ExternalValue(lObject, lHigh), Nothing)
                 Dim lKnown As Boolean = lLow IsNot Nothing AndAlso (lOption <> "BT" OrElse lHighRow IsNot Nothing)
-                If lOption = "CP" Then lKnown = Rows("VALUE", "IOBJNM", lObject).Any(Function(r) Field(r, "EXT") Like lEntry)
+                If lOption = "CP" Then lKnown = Rows("VALUE", "IOBJNM", lObject).Any(Function(r) Matches(Field(r, "EXT"), "CP", lEntry, Nothing))
                 If lKnown AndAlso lOption <> "CP" Then
                     lValues.Add(ValidationPersValue("1", lSign, lOption, ValueKeys(lLow), If(lHighRow Is Nothing, Nothing, ValueKeys(lHighRow))))
                 ElseIf lKnown Then
