@@ -44,8 +44,7 @@ Friend Class SelCollectionTemplate
     End Property
     Public Shadows ReadOnly Property IndexOf(ByVal iValue As SelCollectionEntryTemplate) As Integer
         Get
-            ' Gets the position through the base Item overload that takes an entry rather than an
-            ' index or key.
+            ' Gets the position through the base IndexOf that takes an entry.
             Return MyBase.IndexOf(iValue)
         End Get
     End Property

@@ -513,7 +513,7 @@ Public Class SelGetMetaData
                 cInfoObject.QueryRunTimeReadMode = SELTReadMode.Query
             End If
         End If
-        ' A read mode that is already chosen is kept; only an unset (Nil) one takes the
+        ' A read mode that is already chosen is kept; only an unset (Default) one takes the
         ' run-time proposal. This must stay after the F4QUERYEXEC block so that the proposal
         ' is current.
         If cInfoObject.ReadMode = SELTReadMode.Default Then

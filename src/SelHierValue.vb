@@ -46,7 +46,7 @@ Public Class SelHierValue
   ''' <summary>Sets the display text of the hierarchy node.</summary>
   Friend WriteOnly Property Text() As String
     Set(ByVal Value As String)
-      ' The setter is Friend only, so outside this assembly DisplayText is read-only.
+      ' The setter is Friend only; outside this assembly LongText sets the same text.
       pDisplayText = Value
     End Set
   End Property

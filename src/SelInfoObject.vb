@@ -119,7 +119,7 @@ Friend Class SelInfoObject
 
   Friend Property AllowSettings() As Boolean Implements ISelInfoObject.AllowSettings
     Get
-      ' Friend-only alias for the display-settings flag; it is not part of ISelInfoObject.
+      ' Alias for the display-settings flag; it implements ISelInfoObject.AllowSettings.
       Return pAllowDisplaySettings
     End Get
     Set(ByVal iAllowDisplaySettings As Boolean)
