@@ -238,6 +238,8 @@ Public Class SELConvert
                     mReadMode = SELTReadMode.Query
                 Case "P"
                     mReadMode = SELTReadMode.Planning
+                Case "T"
+                    mReadMode = SELTReadMode.Trex
 
             End Select
             mRetVal(i) = mReadMode
@@ -1822,6 +1824,7 @@ Public Class SELConvert
             Dim mClosingParenthesisFound As Integer = iStringEntry.LastIndexOf("}")
             Dim mOutputValue As String = iStringEntry
             Dim mAlpaString As String = Nothing
+            Dim mCutLength As Integer = 0
             If mOpenParenthesisFound > -1 AndAlso mClosingParenthesisFound > -1 Then
                 ' previous character
                 mAlpaString = iStringEntry.Substring(0, mOpenParenthesisFound)
@@ -1829,11 +1832,12 @@ Public Class SELConvert
                 ' "a{X}" keeps it.
                 If mAlpaString IsNot Nothing AndAlso Not CheckForAlphaCharacters(mAlpaString) Then
                     mOutputValue = mOutputValue.Substring(mOpenParenthesisFound + 1)
+                    mCutLength = mOpenParenthesisFound + 1
                 End If
                 ' next character
                 mAlpaString = iStringEntry.Substring(mClosingParenthesisFound + 1)
                 If mAlpaString IsNot Nothing AndAlso Not CheckForAlphaCharacters(mAlpaString) Then
-                    mOutputValue = mOutputValue.Substring(0, mClosingParenthesisFound - 1)
+                    mOutputValue = mOutputValue.Substring(0, mClosingParenthesisFound - mCutLength)
                 End If
             End If
             ' Any brace left after the trimming is removed, so "{X}" yields "X".
@@ -1967,16 +1971,18 @@ Public Class SELConvert
                 Dim mClosingParenthesisFound As Integer = iStringEntry.LastIndexOf("}")
                 Dim mOutputValue As String = iStringEntry
                 Dim mAlpaString As String = Nothing
+                Dim mCutLength As Integer = 0
                 If mOpenParenthesisFound > -1 AndAlso mClosingParenthesisFound > -1 Then
                     ' previous character
                     mAlpaString = iStringEntry.Substring(0, mOpenParenthesisFound)
                     If mAlpaString IsNot Nothing AndAlso Not CheckForAlphaCharacters(mAlpaString) Then
                         mOutputValue = mOutputValue.Substring(mOpenParenthesisFound + 1)
+                        mCutLength = mOpenParenthesisFound + 1
                     End If
                     ' next character
                     mAlpaString = iStringEntry.Substring(mClosingParenthesisFound + 1)
                     If mAlpaString IsNot Nothing AndAlso Not CheckForAlphaCharacters(mAlpaString) Then
-                        mOutputValue = mOutputValue.Substring(0, mClosingParenthesisFound - 1)
+                        mOutputValue = mOutputValue.Substring(0, mClosingParenthesisFound - mCutLength)
                     End If
                 End If
                 ' Any brace left after the trimming is removed, so "{X}" yields "X".
@@ -2169,7 +2175,7 @@ normal:
             .DisplayText = iSelectionValue.DisplayText
 
             .Operator = iOperator
-            .Sign = SELTSignType.Including
+            .Sign = iSign
             .ObjName = iInfoObjectName
             .HierarchyName = ToHierName(Nothing)
 
@@ -2217,12 +2223,12 @@ normal:
 
                 .HighValue = iHighValue.ValueLowInt
                 .HighValueNC = iHighValue.ValueLowIntNC
-                .HighExternalValue = iHighValue.ValueHighExt
-                .HighExternalValueNC = iHighValue.ValueHighExtNC
+                .HighExternalValue = iHighValue.ValueLowExt
+                .HighExternalValueNC = iHighValue.ValueLowExtNC
 
                 ' Build Value as String: "XXXX" or "XXXX - YYYY"
-                .TechName = iLowValue.ValueLowExt & "-" & iLowValue.ValueHighExt
-                .DisplayText = iLowValue.ValueLowText & "-" & iLowValue.ValueHighText
+                .TechName = iLowValue.ValueLowExt & "-" & iHighValue.ValueLowExt
+                .DisplayText = iLowValue.ValueLowText & "-" & iHighValue.ValueLowText
 
             End If
         End With

@@ -25,13 +25,13 @@ Public Class SELLocalRFCInterface
         Try
             ' Makes sure the file and its root element exist before they are loaded.
             CreateXmlFile(iInfoObjName, iMethodName)
-            Dim readXmlFile As New XmlTextReader(pFilePathPrefix & iInfoObjName & ".xml")
-            readXmlFile.DtdProcessing = DtdProcessing.Prohibit
             Dim xmlDoc As New XmlDocument
-            xmlDoc.Load(readXmlFile)
             ' The reader must be closed here because the same path is reopened for writing
             ' below.
-            readXmlFile.Close()
+            Using readXmlFile As New XmlTextReader(pFilePathPrefix & iInfoObjName & ".xml")
+                readXmlFile.DtdProcessing = DtdProcessing.Prohibit
+                xmlDoc.Load(readXmlFile)
+            End Using
             Dim methodNode As XmlNode
             Dim infoObjNode As XmlNode
             Dim outPutNode As XmlNode
@@ -52,9 +52,9 @@ Public Class SELLocalRFCInterface
             outPutNode.InnerText = iOutPut
             ' Overwrites the file with the whole document as a single line, replacing the
             ' indented layout from CreateXmlFile.
-            Dim writeXmlFile As New StreamWriter(pFilePathPrefix & iInfoObjName & ".xml")
-            writeXmlFile.WriteLine(xmlDoc.OuterXml)
-            writeXmlFile.Close()
+            Using writeXmlFile As New StreamWriter(pFilePathPrefix & iInfoObjName & ".xml")
+                writeXmlFile.WriteLine(xmlDoc.OuterXml)
+            End Using
         Catch ex As Exception
             Throw ex
         End Try
@@ -76,17 +76,17 @@ Public Class SELLocalRFCInterface
     Private Sub GetOutPut(ByVal iInput As String, ByRef eOutPut As String, ByRef eRaw As Byte(), ByVal iInfoObjName As String, ByVal iMethodName As String)
         Dim methodNode As XmlNode = Nothing
         Try
-            Dim readXmlFile As New XmlTextReader(pFilePathPrefix & iInfoObjName & ".xml")
-            readXmlFile.DtdProcessing = DtdProcessing.Prohibit
             Dim xmlDoc As New XmlDocument
-            xmlDoc.Load(readXmlFile)
-            readXmlFile.Close()
+            Using readXmlFile As New XmlTextReader(pFilePathPrefix & iInfoObjName & ".xml")
+                readXmlFile.DtdProcessing = DtdProcessing.Prohibit
+                xmlDoc.Load(readXmlFile)
+            End Using
 
             If xmlDoc.GetElementsByTagName(iMethodName).Count >= 1 Then
                 methodNode = xmlDoc.GetElementsByTagName(iMethodName).Item(0)
             End If
-            Dim outPutNode As XmlNode
-            outPutNode = GetNodebyName(methodNode, "OutPut")
+            Dim outPutNode As XmlNode = Nothing
+            If methodNode IsNot Nothing Then outPutNode = GetNodebyName(methodNode, "OutPut")
             If Not outPutNode Is Nothing Then
                 eOutPut = outPutNode.InnerText
             End If

@@ -142,10 +142,13 @@ Public Class SelCollectionBase
         End Get
         Set(ByVal iValue As ISelCollectionEntry)
             ' The old key is removed before the new one is added, so a replacement with the
-            ' same key works. A key held by another entry makes Hashtable.Add throw.
+            ' same key works. A key held by another entry throws before anything is changed.
             If CheckListCount(iIndex) Then
                 Dim cOldEntry As ISelCollectionEntry = CType(List(iIndex), ISelCollectionEntry)
                 If iValue IsNot cOldEntry AndAlso CheckExistingKey(cOldEntry) Then
+                    If pHashtable.Contains(iValue.Key) AndAlso pHashtable(iValue.Key) IsNot cOldEntry Then
+                        Throw New ArgumentException("Key " & iValue.Key & " is already contained in the collection", "iValue.Key")
+                    End If
                     RemoveHandlers(cOldEntry)
                     pHashtable.Remove(cOldEntry.Key)
                     pHashtable.Add(iValue.Key, iValue)
@@ -318,12 +321,20 @@ Public Class SelCollectionBase
     End Sub
 
     ''' <summary>
-    ''' MemberwiseClone is shallow: the clone shares pHashtable and the underlying list with
-    ''' this instance, so changes made through either one show in both.
+    ''' MemberwiseClone is shallow, so the clone then gets a hashtable and a list of its own
+    ''' holding the same entries, and handles their events itself, as after AddRange.
     ''' </summary>
     Public Overridable Function Clone() As Object Implements ICloneable.Clone
         Dim cClone As SelCollectionBase = CType(Me.MemberwiseClone(), SelCollectionBase)
         cClone.RemoveEventHandlers()
+        cClone.pHashtable = CType(pHashtable.Clone(), Hashtable)
+        ' CollectionBase keeps its list in a private field that only its constructor sets.
+        For Each lField As Reflection.FieldInfo In GetType(CollectionBase).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If lField.FieldType Is GetType(ArrayList) Then lField.SetValue(cClone, New ArrayList(InnerList))
+        Next
+        For Each cEntry As ISelCollectionEntry In InnerList
+            cClone.AddHandlers(cEntry)
+        Next
         Return cClone
     End Function
 

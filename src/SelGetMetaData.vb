@@ -283,7 +283,8 @@ Public Class SelGetMetaData
 
     ''' <summary>
     ''' Clears an existing collection in place, so every other holder of the same reference sees
-    ''' it emptied. LoadVariables caches a copy, which this Clear does not reach.
+    ''' it emptied. LoadVariables caches a copy and takes a copy on a hit, which this Clear does
+    ''' not reach.
     ''' </summary>
     Private Sub InitializeVariables(ByRef cVariables As ISelVariables)
         If cVariables Is Nothing Then
@@ -1231,7 +1232,8 @@ Public Class SelGetMetaData
             selPersValue.ObjName = iInfoObject.TechName
             selPersValue.LowValueNC = valueSet.LOW_INT_NC
             selPersValue.LowValue = valueSet.LOW_INT
-            selPersValue.HighValue = valueSet.HIGH_INT_NC
+            selPersValue.HighValue = valueSet.HIGH_INT
+            selPersValue.HighValueNC = valueSet.HIGH_INT_NC
             selPersValue.LowExternalValue = valueSet.LOW_EXT
             selPersValue.HighExternalValue = valueSet.HIGH_EXT
             selPersValue.LowExternalValueNC = valueSet.LOW_EXT_NC
@@ -1296,8 +1298,8 @@ Public Class SelGetMetaData
             selPersValue.ObjName = iInfoObject.TechName
             selPersValue.LowValueNC = valueSet.LOW_INT_NC
             selPersValue.LowValue = valueSet.LOW_INT
-            selPersValue.HighValue = valueSet.HIGH_INT_NC
-            selPersValue.HighValueNC = valueSet.HIGH_INT
+            selPersValue.HighValue = valueSet.HIGH_INT
+            selPersValue.HighValueNC = valueSet.HIGH_INT_NC
             selPersValue.LowExternalValue = valueSet.LOW_EXT
             selPersValue.HighExternalValue = valueSet.HIGH_EXT
             selPersValue.LowExternalValueNC = valueSet.LOW_EXT_NC
@@ -2198,6 +2200,9 @@ Public Class SelGetMetaData
 
                     Call Me.CreateVariablesGetTables(DirectCast(iInfoObject, SelInfoObject).BaseCharName, iInfoObject.InfoProviderName, itParams, etParams, etValueVars, etHNodeVars, etHierVars, etVersVars, etDateVars)
                     pSelRFCInterface.SAPVariablesGet(itParams, etParams, etValueVars, etHNodeVars, etHierVars, etVersVars, etDateVars, lReturnCode, False)
+                    If lReturnCode <> 0 Then
+                        Throw New SelSelectorException(New Exception("GetVariables: Backend error"))
+                    End If
                     Call Me.FillVariablesFromTable(iInfoObject, etValueVars, etHNodeVars, etHierVars, etVersVars, etDateVars, False)
                 End If
                 ' The cache gets a copy, so a later InitializeVariables that clears
@@ -2212,8 +2217,12 @@ Public Class SelGetMetaData
                 SELDataCache.Add(lVariables)
                 Exit Sub
             Else
-                ' A cache hit assigns the cached collection itself, not a copy.
-                pAllVariables = DirectCast(lVariables.Value, ISelVariables)
+                ' A cache hit assigns a copy as well, so a later load that clears pAllVariables in
+                ' place leaves the cached entry intact.
+                pAllVariables = DirectCast(lVariables.Value, ISelVariables).CreateVariables()
+                For Each lVariable As ISelVariable In DirectCast(lVariables.Value, ISelVariables)
+                    pAllVariables.Add(lVariable)
+                Next
                 Exit Sub
             End If
 

@@ -38,7 +38,7 @@ Public Class SelRfcInterface
         If CommunicationFactory.SAPConnection.ServerVersion <> "" Then
             CommunicationFactory.RZX0.rszxMessagesGet("1", lErrTable, lErr)
         End If
-        If lErr = 0 And lErrTable.Count <> 0 Then
+        If lErr = 0 AndAlso lErrTable IsNot Nothing AndAlso lErrTable.Count <> 0 Then
             If lErrTable.Count > 0 Then
                 ' Only the last message in the table is shown; earlier entries are dropped.
                 With lErrTable.Item(lErrTable.Count - 1)

@@ -202,15 +202,14 @@ Friend Sub New(ByVal iDataTable As DataTable, ByVal iInfoObjectName As String)
 
     ''' <summary>
     ''' Renames the columns by position. Column i takes the value stored under the integer key i +
-    ''' 1, so the dictionary must use keys 1 to Count. A failed rename is caught and the loop goes
-    ''' on with the next column.
+    ''' 1, so the dictionary must use keys 1 to Count. A failed rename is passed on to the caller.
     ''' </summary>
     Public Sub ImportColumnNames(ByVal iColumnNames As System.Collections.IDictionary)
         For i As Integer = 0 To iColumnNames.Count - 1
             Try
                 pDataTable.Columns.Item(i).ColumnName = CStr(iColumnNames(i + 1))
             Catch eEx As Exception
-                Diagnostics.Debugger.Break()
+                Throw
             End Try
         Next
     End Sub

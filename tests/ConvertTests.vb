@@ -130,6 +130,7 @@ Public Class ConvertTests
         Next
         Assert.Equal("A-1|B-2", Parse("{a-1}-{b-2}")(0).ValueLowExt & "|" & Parse("{a-1}-{b-2}")(0).ValueHighExt)
         Assert.Equal("A-1", Parse("{a-1}")(0).ValueLowExt)
+        Assert.Equal("AX", Parse("a{x}")(0).ValueLowExt)
         Assert.Equal("BT", Parse("A–B")(0).ValueOperator)
         Assert.Equal(0, Parse("  ").Count)
     End Sub
@@ -143,10 +144,13 @@ Public Class ConvertTests
         Assert.Equal("I", lBang.ValueSign)
         Assert.Equal("!", lBang.ValueLowExt)
         Assert.Equal("<5", SELConvert.ToSelectedValues("<5", Customer(), ";", True)(0).ValueLowExt)
+        Assert.Equal("AX", SELConvert.ToSelectedValues("a{x}", Customer(), ";", True)(0).ValueLowExt)
         Dim lLow As ISelFullSelectedValue = Parse("1001")(0)
         Dim lRange As ISelFullSelectedValue = SELConvert.ToSelectedValue(lLow, Nothing, SELTOperatorType.Between)
         Assert.Equal("1001", lRange.ValueHighInt)
         Assert.Throws(Of Exception)(Function() SELConvert.ToPersonalValue(lLow, Nothing, False, SELTOperatorType.Between))
+        Dim lPersonalRange As ISelPersonalValue = SELConvert.ToPersonalValue(lLow, Parse("1003")(0), False, SELTOperatorType.Between)
+        Assert.Equal("1001-1003|1003", lPersonalRange.TechName & "|" & lPersonalRange.HighExternalValue)
     End Sub
 
     <Fact>
@@ -157,6 +161,7 @@ Public Class ConvertTests
         Assert.Equal("AB*|CP|!FLATLIST", lPattern.ValueLowExt & "|" & lPattern.ValueOperator & "|" & lPattern.HierName)
         Dim lDate As ISelFullSelectedValue = SELConvert.ToSelectedValue(New Date(2026, 1, 2), "0CALDAY", SELTOperatorType.LessEqual, SELTSignType.Excluding)
         Assert.Equal("02.01.2026|20260102|LE|E", lDate.ValueLowExt & "|" & lDate.ValueLowInt & "|" & lDate.ValueOperator & "|" & lDate.ValueSign)
+        Assert.Equal(SELTSignType.Excluding, SELConvert.ToPersonalValue(New SelHierValue With {.TechName = "1001"}, "0CUSTOMER", False, SELTOperatorType.Equal, SELTSignType.Excluding).Sign)
     End Sub
 
     <Fact>

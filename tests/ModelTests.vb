@@ -50,6 +50,20 @@ Public Class ModelTests
     End Sub
 
     <Fact>
+    Public Sub CollectionKeepsItsEntriesOnADuplicateKeyAndWhenItsCloneIsCleared()
+        Dim lList As New SelSelectedValues()
+        Dim lA As SelSelectedValue = CType(Value("1000"), SelSelectedValue)
+        lList.Add(lA)
+        lList.Add(CType(Value("1001"), SelSelectedValue))
+        Assert.Throws(Of ArgumentException)(Sub() lList(0) = CType(Value("1001"), SelSelectedValue))
+        Assert.Same(lA, lList(SELConvert.ToSelectedValueKey(lA)))
+        Dim lClone As SelSelectedValues = CType(lList.Clone(), SelSelectedValues)
+        lClone.Clear()
+        Assert.Equal(2, lList.Count)
+        Assert.Same(lA, lList(SELConvert.ToSelectedValueKey(lA)))
+    End Sub
+
+    <Fact>
     Public Sub PersonalValuesFromConversions()
         Dim lValues As ISelPersonalValues = New SelPersonalValues()
         Dim lSingle As ISelPersonalValue = SELConvert.ToPersonalValue(Value("1000"), False)

@@ -72,7 +72,10 @@ Public Class PersonalTests
 
     <Fact>
     Public Sub LoadKeepsOnlyEntriesMeetingAFilterCondition()
-        SaveFavourites(Entry("1001"), Entry("1002", "1004"))
+        Dim lRange As ISelPersonalValue = Entry("1002", "1004")
+        lRange.HighValue = "0000001004"
+        lRange.HighValueNC = "1004"
+        SaveFavourites(Entry("1001"), lRange)
         Dim lSingle As New SelPersFilterCondition With {.ValueFlag = SELTPersValFlag.Value, .ParameterSelection = SELTParameterSelection.SingleValue}
         Dim lInterval As New SelPersFilterCondition With {.ValueFlag = SELTPersValFlag.Value, .ParameterSelection = SELTParameterSelection.Interval}
         Dim lExcluding As New SelPersFilterCondition With {.ValueFlag = SELTPersValFlag.Value, .Sign = SELTSignType.Excluding}
@@ -81,6 +84,7 @@ Public Class PersonalTests
         Assert.Equal({"1001"}, Names(mSource.Favourites))
         mSource.LoadFavourites(mInfo, {New SelPersFilterCondition, lInterval})
         Assert.Equal({"1001", "1002 - 1004"}, Names(mSource.Favourites))
+        Assert.Equal("0000001004|1004", mSource.Favourites(1).HighValue & "|" & mSource.Favourites(1).HighValueNC)
         mSource.LoadFavourites(mInfo, {lExcluding})
         Assert.Equal(0, mSource.Favourites.Count)
     End Sub

@@ -24,6 +24,10 @@ Public Class VariableTests
         Assert.True(lChosen.Add(lVariables("VAR0003")))
         Assert.False(lChosen.Add(lVariables("VAR0003")))
         Assert.Equal("ZCUST_HIER", lChosen(0).TechName)
+        lContext.ValueSource.LoadVariables(lContext.SelectionObject)
+        lContext.ValueSource.LoadVariables(SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0COUNTRY").SelectionObject)
+        lContext.ValueSource.LoadVariables(lContext.SelectionObject)
+        Assert.Equal(4, lContext.ValueSource.Variables.Count)
 
         SELDataCache.ClearCache()
         SELContextFactory.ContextQDIsFilterArea = True

@@ -152,6 +152,10 @@ Public Class WrapperTests
         Assert.Null(lError)
         Assert.Equal({"Reading data for info object", "Characteristic 0NOTHING does not exist"}, lShown)
         Assert.Equal(1, lSubRc)
+        ConnectVersion("")
+        lShown = MessageShown(Sub() SelRfcInterface.SAPSingleInfoObjectGet("0NOTHING", "A", "", Nothing, Nothing, lSubRc), lError)
+        Assert.Null(lError)
+        Assert.Equal("Operation failed! No detailed error information from backend available", lShown(1))
     End Sub
 
     <Fact>
@@ -224,6 +228,12 @@ Public Class WrapperTests
             Assert.Equal({2, "Becker Trading GmbH"}, New Object() {lSource.Values.Count, lSource.Values(1).LongText})
             lSource.LoadVariables(lObject)
             Assert.Equal("ZCUST_EU", lSource.Variables(0).TechName)
+            Dim lOutPut As String = "unchanged"
+            Call New SELLocalRFCInterface().SAPNetInterfaceGet("", lOutPut, Nothing, "0CUSTOMER", "LoadHierarchies")
+            Assert.Equal("unchanged", lOutPut)
+            lCache.<LoadValues1>.<OutPut>.Value = lStructure.ToString.Replace("</T_DYNDATA_STRUCTURE>", "<RSMD_RS_SH_IOBJNM_POS><IOBJNM>0COUNTRY</IOBJNM><ROLE>ATTR</ROLE><PRSNT>INT</PRSNT><POSITION>3</POSITION></RSMD_RS_SH_IOBJNM_POS></T_DYNDATA_STRUCTURE>")
+            IO.File.WriteAllText("C:\SelectorCache\Cache_0CUSTOMER.xml", lCache.ToString)
+            Assert.ThrowsAny(Of IndexOutOfRangeException)(Sub() lSource.LoadValues(lObject, Nothing, lObject.Attributes))
             Dim lMissing As ISelInfoObject = SELContextFactory.GetDefaultContext(SELTCaller.QueryDefinition, "0COUNTRY").SelectionObject
             Assert.ThrowsAny(Of IO.IOException)(Function() lSource.LoadInfoObject("0COUNTRY", lMissing))
         Finally
