@@ -4,7 +4,7 @@ Imports com.sap.bi.et.selector.xbase
 ''' A saved personal favourite: the range ends in converted, not-converted, external and text forms,
 ''' plus sign, operator, hierarchy context and optional child values.
 ''' </summary>
-Partial Public Class SelPersonalValue
+Public Class SelPersonalValue
   Inherits SelCollectionEntryBase
   Implements ISelPersonalValue
 

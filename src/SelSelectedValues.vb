@@ -3,7 +3,7 @@ Imports com.sap.bi.et.selector.xbase
 ''' <summary>
 ''' Collection of the filter values a user picked, with typed wrappers over SelCollectionBase.
 ''' </summary>
-Partial Public Class SelSelectedValues
+Public Class SelSelectedValues
   Inherits SelCollectionBase
   Implements ISelFullSelectedValues
 

@@ -1,3 +1,0 @@
-''' <exclude />
-Partial Public Class SelSelectedValues
-End Class
