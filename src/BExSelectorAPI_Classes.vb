@@ -555,8 +555,8 @@ Class SelHierNodeValue
 
     ''' <summary>
     ''' A second property named HasChildren cannot be declared, so the interface member is
-    ''' implemented by the private HasChildren1 below. NodeKey, ParentKey and NodeIObjName
-    ''' follow the same pattern.
+    ''' implemented by the private ISelHierNodeValue_HasChildren below. NodeKey, ParentKey and
+    ''' NodeIObjName follow the same pattern.
     ''' </summary>
     Friend WriteOnly Property HasChildren() As Boolean
         Set(ByVal iValue As Boolean)
@@ -639,25 +639,25 @@ Class SelHierNodeValue
     ''' Private, so reachable only through ISelHierNodeValue; this is where the value written by
     ''' the Friend HasChildren is read back.
     ''' </summary>
-    Private ReadOnly Property HasChildren1() As Boolean Implements ISelHierNodeValue.HasChildren
+    Private ReadOnly Property ISelHierNodeValue_HasChildren() As Boolean Implements ISelHierNodeValue.HasChildren
         Get
             Return pHasChildren
         End Get
     End Property
 
-    Private ReadOnly Property NodeKey1() As String Implements ISelHierNodeValue.NodeKey
+    Private ReadOnly Property ISelHierNodeValue_NodeKey() As String Implements ISelHierNodeValue.NodeKey
         Get
             Return pNodeKey
         End Get
     End Property
 
-    Private ReadOnly Property ParentKey1() As String Implements ISelHierNodeValue.ParentKey
+    Private ReadOnly Property ISelHierNodeValue_ParentKey() As String Implements ISelHierNodeValue.ParentKey
         Get
             Return pParentKey
         End Get
     End Property
 
-    Private ReadOnly Property NodeIObjName1() As String Implements ISelHierNodeValue.NodeIObjName
+    Private ReadOnly Property ISelHierNodeValue_NodeIObjName() As String Implements ISelHierNodeValue.NodeIObjName
         Get
             Return pNodeIObjName
         End Get
@@ -819,7 +819,7 @@ Public Class SelHierSelectionConditions
     ''' Private, so outside callers see only the typed Item; interface callers reach it through
     ''' ISelHierSelectionConditions.Item.
     ''' </summary>
-    Private Property InterfaceItem(ByVal iIndex As Int32) As ISelHierSelectionCondition Implements ISelHierSelectionConditions.Item
+    Private Property ISelHierSelectionConditions_Item(ByVal iIndex As Int32) As ISelHierSelectionCondition Implements ISelHierSelectionConditions.Item
         Get
             Return Me.Item(iIndex)
         End Get
@@ -830,7 +830,7 @@ Public Class SelHierSelectionConditions
         End Set
     End Property
 
-    Private Property InterfaceItem(ByVal iKey As String) As ISelHierSelectionCondition Implements ISelHierSelectionConditions.Item
+    Private Property ISelHierSelectionConditions_Item(ByVal iKey As String) As ISelHierSelectionCondition Implements ISelHierSelectionConditions.Item
         Get
             Return CType(Me.Item(iKey), ISelHierSelectionCondition)
         End Get

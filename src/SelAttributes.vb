@@ -59,7 +59,7 @@ Partial Friend Class SelAttributes
     ''' This is private and reachable only through ISelAttributes. The setter throws
     ''' InvalidCastException for any ISelAttribute that is not a SelAttribute.
     ''' </summary>
-    Private Property ItemFromInterface(ByVal iIndex As Integer) As ISelAttribute Implements ISelAttributes.Item
+    Private Property ISelAttributes_Item(ByVal iIndex As Integer) As ISelAttribute Implements ISelAttributes.Item
         Get
             Return Item(iIndex)
         End Get
@@ -71,11 +71,11 @@ Partial Friend Class SelAttributes
     ''' <summary>
     ''' This looks up by key string, not by attribute instance.
     ''' </summary>
-    Private Function ContainsFromInterface(ByVal iKey As String) As Boolean Implements ISelAttributes.Contains
+    Private Function ISelAttributes_Contains(ByVal iKey As String) As Boolean Implements ISelAttributes.Contains
         Return MyBase.Contains(iKey)
     End Function
 
-    Private Property ItemFromInterface(ByVal iKey As String) As ISelAttribute Implements ISelAttributes.Item
+    Private Property ISelAttributes_Item(ByVal iKey As String) As ISelAttribute Implements ISelAttributes.Item
         Get
             ' This casts straight from the base item, bypassing the typed string indexer.
             Return CType(MyBase.Item(iKey), ISelAttribute)

@@ -422,27 +422,27 @@ Friend Class SelVariable
     ''' These private members implement the interface read-only. The Friend properties above still
     ''' allow setting within the assembly.
     ''' </summary>
-    Private ReadOnly Property LongText_Inter() As String Implements ISelVariable.LongText
+    Private ReadOnly Property ISelVariable_LongText() As String Implements ISelVariable.LongText
 		Get
             Return Me.LongText
         End Get
 	End Property
-	Private ReadOnly Property ParameterSelection_Inter() As SELTParameterSelection Implements ISelVariable.ParameterSelection
+	Private ReadOnly Property ISelVariable_ParameterSelection() As SELTParameterSelection Implements ISelVariable.ParameterSelection
 		Get
 			Return Me.ParameterSelection
 		End Get
 	End Property
-	Private ReadOnly Property TechName_Inter() As String Implements ISelVariable.TechName
+	Private ReadOnly Property ISelVariable_TechName() As String Implements ISelVariable.TechName
 		Get
 			Return Me.TechName
 		End Get
 	End Property
-	Private ReadOnly Property Uid_Inter() As String Implements ISelVariable.Uid
+	Private ReadOnly Property ISelVariable_Uid() As String Implements ISelVariable.Uid
 		Get
 			Return Me.Uid
 		End Get
 	End Property
-	Private ReadOnly Property VariableType_Inter() As SELTVariableType Implements ISelVariable.VariableType
+	Private ReadOnly Property ISelVariable_VariableType() As SELTVariableType Implements ISelVariable.VariableType
 		Get
 			Return Me.VariableType
 		End Get
@@ -454,17 +454,17 @@ Friend Class SelVariable
             Return Me.LongText
         End Get
 	End Property
-    Private ReadOnly Property IsContextFree_Inter() As Boolean Implements ISelVariable.IsContextFree
+    Private ReadOnly Property ISelVariable_IsContextFree() As Boolean Implements ISelVariable.IsContextFree
         Get
             Return Me.IsContextFree
         End Get
     End Property
-    Private ReadOnly Property IsDate_Inter() As Boolean Implements ISelVariable.IsDate
+    Private ReadOnly Property ISelVariable_IsDate() As Boolean Implements ISelVariable.IsDate
         Get
             Return Me.IsDate
         End Get
     End Property
-    Private ReadOnly Property IsVersion_Inter() As Boolean Implements ISelVariable.IsVersion
+    Private ReadOnly Property ISelVariable_IsVersion() As Boolean Implements ISelVariable.IsVersion
         Get
             Return Me.IsVersion
         End Get
@@ -512,7 +512,7 @@ Public MustInherit Class SelCollectionEntryBase
 
 #End Region
 
-    Private ReadOnly Property _DLListKey() As String Implements ISelCollectionEntry.Key
+    Private ReadOnly Property ISelCollectionEntry_Key() As String Implements ISelCollectionEntry.Key
         Get
             Return Me._Key
         End Get

@@ -32,7 +32,7 @@ Friend Class SelCollectionEntryTemplate
     ''' <summary>
     ''' Exposes the same pKey through ISelCollectionEntry, so both Key properties always agree.
     ''' </summary>
-    Private ReadOnly Property Key1() As String Implements ISelCollectionEntry.Key
+    Private ReadOnly Property ISelCollectionEntry_Key() As String Implements ISelCollectionEntry.Key
         Get
             Return pKey
         End Get

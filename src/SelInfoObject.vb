@@ -668,7 +668,7 @@ Friend Class SelInfoObject
   ''' The interface member is routed to the Friend property, so both access paths read and write the
   ''' same field.
   ''' </summary>
-  Private Property _UseConcatenatedValue() As Boolean Implements ISelInfoObject.UseConcatenatedValue
+  Private Property ISelInfoObject_UseConcatenatedValue() As Boolean Implements ISelInfoObject.UseConcatenatedValue
     Get
       Return UseConcatenatedValue
     End Get

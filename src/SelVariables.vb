@@ -87,13 +87,13 @@ Class SelVariables
         Return Count > lCount
     End Function
 
-    Private ReadOnly Property ItemBase(ByVal iIndex As Integer) As ISelVariable Implements ISelVariables.Item
+    Private ReadOnly Property ISelVariables_Item(ByVal iIndex As Integer) As ISelVariable Implements ISelVariables.Item
         Get
             Return Item(iIndex)
         End Get
     End Property
 
-    Private ReadOnly Property ItemBase(ByVal iKey As String) As ISelVariable Implements ISelVariables.Item
+    Private ReadOnly Property ISelVariables_Item(ByVal iKey As String) As ISelVariable Implements ISelVariables.Item
         Get
             Return Item(iKey)
         End Get

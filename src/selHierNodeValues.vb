@@ -94,12 +94,12 @@ Friend Class SelHierNodeValues
   End Function
 #End Region
 #Region "Properties"
-  Private ReadOnly Property Item1(ByVal iIndex As Integer) As ISelHierNodeValue Implements ISelHierNodeValues.Item
+  Private ReadOnly Property ISelHierNodeValues_Item(ByVal iIndex As Integer) As ISelHierNodeValue Implements ISelHierNodeValues.Item
     Get
       Return Item(iIndex)
     End Get
   End Property
-  Private ReadOnly Property Item1(ByVal iKey As String) As ISelHierNodeValue Implements ISelHierNodeValues.Item
+  Private ReadOnly Property ISelHierNodeValues_Item(ByVal iKey As String) As ISelHierNodeValue Implements ISelHierNodeValues.Item
     Get
       Return Item(iKey)
     End Get

@@ -93,12 +93,12 @@ Public Class SelHierValues
 #End Region
 
 #Region "Properties"
-    Private ReadOnly Property Item1(ByVal iIndex As Integer) As ISelSelectionValue Implements ISelSelectionValues.Item
+    Private ReadOnly Property ISelSelectionValues_Item(ByVal iIndex As Integer) As ISelSelectionValue Implements ISelSelectionValues.Item
         Get
             Return Item(iIndex)
         End Get
     End Property
-    Private ReadOnly Property Item1(ByVal iKey As String) As ISelSelectionValue Implements ISelSelectionValues.Item
+    Private ReadOnly Property ISelSelectionValues_Item(ByVal iKey As String) As ISelSelectionValue Implements ISelSelectionValues.Item
         Get
             Return Item(iKey)
         End Get

@@ -100,7 +100,7 @@ Friend Class SelHierarchies
   ''' <summary>
   ''' Private, so interface callers get ISelHierarchy while class callers get the typed Item.
   ''' </summary>
-  Private Property Item1(ByVal iIndex As Integer) As ISelHierarchy Implements ISelHierarchies.Item
+  Private Property ISelHierarchies_Item(ByVal iIndex As Integer) As ISelHierarchy Implements ISelHierarchies.Item
     Get
       Return Item(iIndex)
     End Get
@@ -108,7 +108,7 @@ Friend Class SelHierarchies
       Item(iIndex) = CType(Value, SelHierarchy)
     End Set
   End Property
-  Private Property Item1(ByVal iKey As String) As ISelHierarchy Implements ISelHierarchies.Item
+  Private Property ISelHierarchies_Item(ByVal iKey As String) As ISelHierarchy Implements ISelHierarchies.Item
     Get
       Return Item(iKey)
     End Get

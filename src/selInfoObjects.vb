@@ -81,7 +81,7 @@ Friend Class SelInfoObjects
 #Region "Methods"
 #End Region
 #Region "Properties"
-  Private Property Item1(ByVal iIndex As Integer) As ISelInfoObject Implements ISelInfoObjects.Item
+  Private Property ISelInfoObjects_Item(ByVal iIndex As Integer) As ISelInfoObject Implements ISelInfoObjects.Item
     Get
       Return Item(iIndex)
     End Get
@@ -92,10 +92,10 @@ Friend Class SelInfoObjects
   ''' <summary>
   ''' Private, so it is reachable only through ISelInfoObjects. It looks up by key string.
   ''' </summary>
-  Private Function Contains1(ByVal iKey As String) As Boolean Implements ISelInfoObjects.Contains
+  Private Function ISelInfoObjects_Contains(ByVal iKey As String) As Boolean Implements ISelInfoObjects.Contains
     Return Contains(iKey)
   End Function
-  Private Property Item1(ByVal iKey As String) As ISelInfoObject Implements ISelInfoObjects.Item
+  Private Property ISelInfoObjects_Item(ByVal iKey As String) As ISelInfoObject Implements ISelInfoObjects.Item
     Get
       ' Casts to ISelInfoObject only, so unlike the typed Item it does not require the entry to
       ' be a SelInfoObject.

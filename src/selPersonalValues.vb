@@ -98,7 +98,7 @@ Public Class SelPersonalValues
 #End Region
 
 #Region "Properties"
-    Private Property Item1(ByVal iIndex As Integer) As ISelPersonalValue Implements ISelPersonalValues.Item
+    Private Property ISelPersonalValues_Item(ByVal iIndex As Integer) As ISelPersonalValue Implements ISelPersonalValues.Item
         Get
             Return Item(iIndex)
         End Get
@@ -106,7 +106,7 @@ Public Class SelPersonalValues
             Item(iIndex) = CType(Value, SelPersonalValue)
         End Set
     End Property
-    Private Property Item1(ByVal iKey As String) As ISelPersonalValue Implements ISelPersonalValues.Item
+    Private Property ISelPersonalValues_Item(ByVal iKey As String) As ISelPersonalValue Implements ISelPersonalValues.Item
         Get
             Return Item(iKey)
         End Get

@@ -106,7 +106,7 @@ Public Class SelSelectionConditions
 #End Region
 
 #Region "Properties"
-    Private Property Item1(ByVal iIndex As Integer) As ISelSelectionCondition Implements ISelSelectionConditions.Item
+    Private Property ISelSelectionConditions_Item(ByVal iIndex As Integer) As ISelSelectionCondition Implements ISelSelectionConditions.Item
         Get
             Return Item(iIndex)
         End Get
@@ -115,7 +115,7 @@ Public Class SelSelectionConditions
         End Set
     End Property
 
-    Private Property Item1(ByVal iKey As String) As ISelSelectionCondition Implements ISelSelectionConditions.Item
+    Private Property ISelSelectionConditions_Item(ByVal iKey As String) As ISelSelectionCondition Implements ISelSelectionConditions.Item
         Get
             Return Item(iKey)
         End Get

@@ -97,14 +97,14 @@ Friend Class SelSelectionValues
 #Region "Methods"
 #End Region
 #Region "Properties"
-    Private ReadOnly Property Item1(ByVal iIndex As Integer) As ISelSelectionValue Implements ISelSelectionValues.Item
+    Private ReadOnly Property ISelSelectionValues_Item(ByVal iIndex As Integer) As ISelSelectionValue Implements ISelSelectionValues.Item
         Get
             ' Wraps the row in a new SelSelectionValue on every read. An index outside Rows
             ' raises IndexOutOfRangeException.
             Return New SelSelectionValue(Me.pDataTable.Rows(iIndex), Me.pColumnNames)
         End Get
     End Property
-    Private ReadOnly Property Item1(ByVal iKey As String) As ISelSelectionValue Implements ISelSelectionValues.Item
+    Private ReadOnly Property ISelSelectionValues_Item(ByVal iKey As String) As ISelSelectionValue Implements ISelSelectionValues.Item
         Get
             ' Rows.Find needs a primary key on the table, otherwise it throws
             ' MissingPrimaryKeyException. For an unknown key it returns Nothing, and the
