@@ -732,11 +732,11 @@ Public Class SelGetMetaData
 
             ' Only the first S_HIER_SEARCH_RESULTS element is read. If there is none, Item(0)
             ' returns Nothing and OuterXml throws, which lands in the Catch.
-            Dim noter As XmlNode = doc.GetElementsByTagName("S_HIER_SEARCH_RESULTS").Item(0)
-            Dim readNote As XmlTextReader = New XmlTextReader(noter.OuterXml, XmlNodeType.Element, Nothing)
-            readNote.XmlResolver = Nothing
+            Dim resultsNode As XmlNode = doc.GetElementsByTagName("S_HIER_SEARCH_RESULTS").Item(0)
+            Dim reader As XmlTextReader = New XmlTextReader(resultsNode.OuterXml, XmlNodeType.Element, Nothing)
+            reader.XmlResolver = Nothing
 
-            daSet.ReadXml(readNote, XmlReadMode.InferSchema)
+            daSet.ReadXml(reader, XmlReadMode.InferSchema)
             ' This is set after ReadXml, so it affects later comparisons on the data set, not
             ' how the XML was read.
             daSet.CaseSensitive = True
@@ -785,10 +785,10 @@ Public Class SelGetMetaData
     ''' the result at once.
     ''' </summary>
     Private Function DeSerializeReturn(ByVal iString As String) As SelSelectorDeSer_Page
-        Dim create As XmlSerializer
-        Dim note As XmlNode
-        Dim page As New XmlDocument
-        Dim message As SelSelectorDeSer_Page
+        Dim serializer As XmlSerializer
+        Dim pageNode As XmlNode
+        Dim doc As New XmlDocument
+        Dim result As SelSelectorDeSer_Page
 
         If iString = String.Empty Then
             Return Nothing
@@ -803,17 +803,16 @@ Public Class SelGetMetaData
 
                 ' As in DeSerializeHierSearchResults, no external DTD or entity is resolved,
                 ' either here or by the fragment reader.
-                page.XmlResolver = Nothing
-                page.LoadXml(iString)
-                create = New XmlSerializer(GetType(SelSelectorDeSer_Page))
-                ' If no PAGE element exists, note is Nothing and the next line throws
+                doc.XmlResolver = Nothing
+                doc.LoadXml(iString)
+                serializer = New XmlSerializer(GetType(SelSelectorDeSer_Page))
+                ' If no PAGE element exists, pageNode is Nothing and the next line throws
                 ' NullReferenceException, which is logged and rethrown.
-                note = page.GetElementsByTagName("PAGE").Item(0)
+                pageNode = doc.GetElementsByTagName("PAGE").Item(0)
 
-                Dim read As XmlTextReader = New XmlTextReader(note.OuterXml, XmlNodeType.Element, Nothing)
-                read.XmlResolver = Nothing
-                Dim seg As Object = create.Deserialize(read)
-                message = If(seg Is Nothing, Nothing, CType(seg, SelSelectorDeSer_Page))
+                Dim reader As XmlTextReader = New XmlTextReader(pageNode.OuterXml, XmlNodeType.Element, Nothing)
+                reader.XmlResolver = Nothing
+                result = CType(serializer.Deserialize(reader), SelSelectorDeSer_Page)
 
             Catch ex As Exception
                 ' The stack trace is logged here because Throw ex on the next line restarts
@@ -823,7 +822,7 @@ Public Class SelGetMetaData
 
             End Try
 
-            Return message
+            Return result
         End If
     End Function
 
@@ -834,21 +833,21 @@ Public Class SelGetMetaData
     ''' only when it is set.
     ''' </summary>
     Private Sub FillAttrNameTable(ByRef iParameter As SelParameter, ByVal iAttrList As ISelAttributes)
-        Dim decision As SelAttribute
+        Dim lAttribute As SelAttribute
         Dim subscript As Integer = 1
 
         ' Get Selection Tables
-        For Each decision In iAttrList
-            If decision.Visible Then
-                iParameter.Add("ATTRIB_NAME", subscript, decision.TechName)
-                iParameter.Add("ATTRIB_ROLE", subscript, decision.Role)
-                If decision.TextObject.LongTextExist = True Then
+        For Each lAttribute In iAttrList
+            If lAttribute.Visible Then
+                iParameter.Add("ATTRIB_NAME", subscript, lAttribute.TechName)
+                iParameter.Add("ATTRIB_ROLE", subscript, lAttribute.Role)
+                If lAttribute.TextObject.LongTextExist = True Then
                     iParameter.Add("LONG_TEXT", subscript, "X")
                 End If
-                If decision.TextObject.MediumTextExist = True Then
+                If lAttribute.TextObject.MediumTextExist = True Then
                     iParameter.Add("MEDIUM_TEXT", subscript, "X")
                 End If
-                If decision.TextObject.ShortTextExist = True Then
+                If lAttribute.TextObject.ShortTextExist = True Then
                     iParameter.Add("SHORT_TEXT", subscript, "X")
                 End If
 
@@ -1071,8 +1070,8 @@ Public Class SelGetMetaData
 
         Dim columnWidth As Integer ' Calculate Columnwidth
 
-        Dim dgts As New DataGridTableStyle
-        dgts.MappingName = "SelPersonalValues"
+        Dim tableStyle As New DataGridTableStyle
+        tableStyle.MappingName = "SelPersonalValues"
 
         key.HeaderText = SELTexts.Key
         key.MappingName = "Key"
@@ -1082,7 +1081,7 @@ Public Class SelGetMetaData
         nodeIObjName.MappingName = "NodeIObjName"
 
         ' Calculate columnwidth
-        columnWidth = CInt((cDataGrid.Width - dgts.RowHeaderWidth - 10) / usedColumns)
+        columnWidth = CInt((cDataGrid.Width - tableStyle.RowHeaderWidth - 10) / usedColumns)
 
         'Set Columnwidth
         key.Width = 0
@@ -1092,15 +1091,15 @@ Public Class SelGetMetaData
         objName.Width = columnWidth
         nodeIObjName.Width = columnWidth
 
-        dgts.GridColumnStyles.Clear()
+        tableStyle.GridColumnStyles.Clear()
         ' Add Column to DataGridTable
-        dgts.GridColumnStyles.Add(key)
-        dgts.GridColumnStyles.Add(objName)
-        dgts.GridColumnStyles.Add(nodeIObjName)
+        tableStyle.GridColumnStyles.Add(key)
+        tableStyle.GridColumnStyles.Add(objName)
+        tableStyle.GridColumnStyles.Add(nodeIObjName)
 
         ' Add DataGridTable to Grid
         cDataGrid.TableStyles.Clear()
-        cDataGrid.TableStyles.Add(dgts)
+        cDataGrid.TableStyles.Add(tableStyle)
     End Sub
 
     ''' <summary>
@@ -1114,8 +1113,8 @@ Public Class SelGetMetaData
         Dim txtMd As New DataGridTextBoxColumn
         Dim txtSh As New DataGridTextBoxColumn
 
-        Dim dgts As New DataGridTableStyle
-        dgts.MappingName = "SelPersonalValues"
+        Dim tableStyle As New DataGridTableStyle
+        tableStyle.MappingName = "SelPersonalValues"
 
         key.HeaderText = SELTexts.Key
         key.MappingName = "Key"
@@ -1125,14 +1124,14 @@ Public Class SelGetMetaData
         'Set Columnwidth
         key.Width = 0
 
-        dgts.GridColumnStyles.Clear()
+        tableStyle.GridColumnStyles.Clear()
         ' Add Column to DataGridTable
-        dgts.GridColumnStyles.Add(key)
-        dgts.GridColumnStyles.Add(objName)
+        tableStyle.GridColumnStyles.Add(key)
+        tableStyle.GridColumnStyles.Add(objName)
 
         ' Add DataGridTable to Grid
         cDataGrid.TableStyles.Clear()
-        cDataGrid.TableStyles.Add(dgts)
+        cDataGrid.TableStyles.Add(tableStyle)
 
     End Sub
 
@@ -2027,7 +2026,7 @@ Public Class SelGetMetaData
         Dim lIntColumn As New DataGridTextBoxColumn
         Dim lExtColumn As New DataGridTextBoxColumn
         Dim lTextColumn As New DataGridTextBoxColumn
-        Dim serColumnWidth As Integer
+        Dim lColumnWidth As Integer
         Dim lColumns As SelDataColumns = DirectCast(pValues, SelSelectionValues).ColumnNames
 
         ' Starts at 1 for the external key column. The internal key column is hidden and not
@@ -2101,11 +2100,11 @@ Public Class SelGetMetaData
         ' The width is split evenly after the row header and 12 pixels. A 600-pixel grid with
         ' a 35-pixel header and 2 counted columns gives CInt(553 / 2) = 276, since CInt rounds
         ' halves to even. A grid narrower than the header plus 12 gives a negative width.
-        serColumnWidth = CInt((cDataGrid.Width - lTableStyle.RowHeaderWidth - 12) / lUsedColumns)
+        lColumnWidth = CInt((cDataGrid.Width - lTableStyle.RowHeaderWidth - 12) / lUsedColumns)
 
         Dim lColumnStyleItem As DataGridTextBoxColumn
         For Each lColumnStyleItem In lTableStyle.GridColumnStyles
-            lColumnStyleItem.Width = serColumnWidth
+            lColumnStyleItem.Width = lColumnWidth
         Next
 
 
@@ -3550,18 +3549,18 @@ Public Class SelGetMetaData
     ''' </summary>
     Public Shared ReadOnly Property ConnectionSync() As Object
         Get
-            Dim noteReply As Object
+            Dim lSyncObject As Object
             ' A Static local in a Shared property exists once for the class, so every instance
             ' locks on the same list.
-            Static syncReply As New ArrayList
+            Static lSyncList As New ArrayList
             ' Evaluated on every access, so the object returned follows the current connection
             ' state.
             If CommunicationFactory.Connected Then
-                noteReply = CommunicationFactory.SAPConnection
+                lSyncObject = CommunicationFactory.SAPConnection
             Else
-                noteReply = syncReply
+                lSyncObject = lSyncList
             End If
-            Return noteReply
+            Return lSyncObject
         End Get
     End Property
 End Class
