@@ -134,7 +134,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mInfoObjectTypes, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mInfoObjectTypes, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeInfoObjectType) As String
         ' A value outside the table throws IndexOutOfRangeException, including the -1 that an
@@ -148,7 +148,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mSign, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mSign, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeSign) As String
         Return mSign(iValue)
@@ -161,7 +161,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mOpt, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mOpt, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeOpt) As String
         Return mOpt(iValue)
@@ -187,7 +187,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mValuePresentation, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mValuePresentation, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeValuePresentation) As String
         Return mValuePresentation(iValue)
@@ -223,7 +223,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mAggregationType, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mAggregationType, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeAggregationType) As String
         Return mAggregationType(iValue)
@@ -235,7 +235,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mKeyFigureType, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mKeyFigureType, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeKeyFigureType) As String
         Return mKeyFigureType(iValue)
@@ -247,7 +247,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mInternalAbapType, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mInternalAbapType, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeInternalAbapType) As String
         Return mInternalAbapType(iValue)
@@ -270,7 +270,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mElementType, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mElementType, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeElementType) As String
         Return mElementType(iValue)
@@ -285,7 +285,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mScalingFactor, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mScalingFactor, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeScalingFactor) As String
         Return mScalingFactor(iValue)
@@ -297,7 +297,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mNumberPrecision, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mNumberPrecision, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeNumberPrecision) As String
         Return mNumberPrecision(iValue)
@@ -312,7 +312,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mFormulaCollision, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mFormulaCollision, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeFormulaCollision) As String
         Return mFormulaCollision(iValue)
@@ -327,7 +327,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mHidden, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mHidden, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeHidden) As String
         Return mHidden(iValue)
@@ -339,7 +339,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mOperandFlag, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mOperandFlag, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeOperandFlag) As String
         Return mOperandFlag(iValue)
@@ -367,7 +367,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mParameterSelection, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mParameterSelection, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeParameterSelection) As String
         Return mParameterSelection(iValue)
@@ -446,7 +446,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mLayoutType, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mLayoutType, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeLayoutType) As String
         Return mLayoutType(iValue)
@@ -461,7 +461,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mLocalAggregationType, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mLocalAggregationType, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeLocalAggregationType) As String
         Return mLocalAggregationType(iValue)
@@ -481,7 +481,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mDrillstate, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mDrillstate, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeDrillstate) As String
         Return mDrillstate(iValue)
@@ -496,7 +496,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mDisplayResult, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mDisplayResult, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeDisplayResult) As String
         Return mDisplayResult(iValue)
@@ -508,7 +508,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mNormalizationType, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mNormalizationType, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeNormalizationType) As String
         Return mNormalizationType(iValue)
@@ -528,7 +528,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mSortDirection, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mSortDirection, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeSortDirection) As String
         Return mSortDirection(iValue)
@@ -540,7 +540,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mSortBy, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mSortBy, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeSortBy) As String
         Return mSortBy(iValue)
@@ -563,7 +563,7 @@ Friend Class QDgEnum
         If iAbapValue Is Nothing Then
             iAbapValue = ""
         End If
-        Return Array.IndexOf(Of String)(mErrorType, CStr(iAbapValue))
+        Return Array.IndexOf(Of String)(mErrorType, iAbapValue)
     End Function
     Public Shared Function ToAbap(ByVal iValue As QDeErrorType) As String
         Return mErrorType(iValue)

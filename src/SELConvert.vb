@@ -148,7 +148,7 @@ Public Class SELConvert
             Return ""
         Else
             ' Eight digits in yyyyMMdd order, the layout ToDate reads.
-            Return CStr(String.Format("{0:yyyy}{0:MM}{0:dd}", iValue))
+            Return String.Format("{0:yyyy}{0:MM}{0:dd}", iValue)
         End If
 
     End Function
@@ -175,7 +175,7 @@ Public Class SELConvert
         If iValue = TimeSpan.Zero Or iValue = TimeSpan.MinValue Or iValue = TimeSpan.MaxValue Then
             Return ""
         Else
-            Return CStr(String.Format("{0:d2}{1:d2}{2:d2}", iValue.Hours, iValue.Minutes, iValue.Seconds))
+            Return String.Format("{0:d2}{1:d2}{2:d2}", iValue.Hours, iValue.Minutes, iValue.Seconds)
         End If
 
     End Function

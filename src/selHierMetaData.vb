@@ -201,43 +201,37 @@ Public Class SelHierMetaData
 
     Public ReadOnly Property Favourites() As ISelPersonalValues Implements ISelGetMetaData.Favourites
         Get
-            Dim lValues As ISelPersonalValues = Nothing
-            Return lValues
+            Return Nothing
         End Get
     End Property
 
     Public Function FetchValues(ByVal iInfoObjectName As String) As Boolean Implements ISelGetMetaData.FetchValues
-        ' A Boolean set to Nothing is False, so this always reports failure.
-        Dim lResultOK As Boolean = Nothing
-        Return lResultOK
+        ' This always reports failure.
+        Return False
     End Function
 
     Public ReadOnly Property HierNodeValues() As ISelHierNodeValues Implements ISelGetMetaData.HierNodeValues
         Get
-            Dim lValues As ISelHierNodeValues = Nothing
-            Return lValues
+            Return Nothing
         End Get
     End Property
 
     Public ReadOnly Property HierSearchResults() As ISelSelectionValues Implements ISelGetMetaData.HierSearchResults
         Get
-            Dim lValues As ISelSelectionValues = Nothing
-            Return lValues
+            Return Nothing
         End Get
     End Property
 
     Public ReadOnly Property History() As ISelPersonalValues Implements ISelGetMetaData.History
         Get
-            Dim lValues As ISelPersonalValues = Nothing
-            Return lValues
+            Return Nothing
         End Get
     End Property
 
     Public Function LoadHierarchies(ByVal iInfoObjectName As String, ByVal cHierarchies As ISelHierarchies) As SELTProcessResult Implements ISelGetMetaData.LoadHierarchies
         ' Returns the enum's zero value and leaves cHierarchies untouched. Hierarchies are
         ' loaded only inside LoadValues.
-        Dim lProcessResult As SELTProcessResult = Nothing
-        Return lProcessResult
+        Return Nothing
     End Function
 
     Public Sub LoadSettings(ByVal cInfoObject As ISelInfoObject) Implements ISelGetMetaData.LoadSettings
@@ -245,8 +239,7 @@ Public Class SelHierMetaData
     End Sub
 
     Public Function MergeValues() As Boolean Implements ISelGetMetaData.MergeValues
-        Dim lResultOK As Boolean = Nothing
-        Return lResultOK
+        Return False
     End Function
 
     Public Sub SaveFavourites(ByVal iInfoObject As ISelInfoObject, Optional ByVal iValueSetType As String = "F") Implements ISelGetMetaData.SaveFavourites
@@ -267,8 +260,7 @@ Public Class SelHierMetaData
 
     Public ReadOnly Property SearchResults() As ISelSelectionValues Implements ISelGetMetaData.SearchResults
         Get
-            Dim lValues As ISelSelectionValues = Nothing
-            Return lValues
+            Return Nothing
         End Get
     End Property
     

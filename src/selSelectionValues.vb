@@ -138,7 +138,7 @@ Friend Class SelSelectionValues
     End Sub
     Public Function Contains1(ByVal iKey As String) As Boolean Implements ISelSelectionValues.Contains
         ' Rows.Contains also requires a primary key on the table.
-        Return CBool(Me.pDataTable.Rows.Contains(iKey))
+        Return Me.pDataTable.Rows.Contains(iKey)
     End Function
 
     Public Function CreateSelectionValues() As ISelSelectionValues Implements api.ISelSelectionValues.CreateSelectionValues
